@@ -1457,6 +1457,11 @@ Class AccountingSoftwareRoutines
                     SalesTaxCodeModel.SalesTaxCode = myTaxCode.SalesTaxCode
                     SalesTaxCodeModel.Description = myTaxCode.Description
                     SalesTaxCodeModel.TaxFreight = myTaxCode.TaxFreight
+                    ' Each filled authority slot of the code, in slot order.
+                    SalesTaxCodeModel.TaxAuthorities = New List(Of Sage50TaxAuthority)
+                    For Slot As Short = 1 To 20
+                        If myTaxCode.Authority(Slot) <> "" Then SalesTaxCodeModel.TaxAuthorities.Add(New Sage50TaxAuthority With {.ID = myTaxCode.Authority(Slot)})
+                    Next
                     RetVal.Add(SalesTaxCodeModel)
                     'read the next record
                     Status = myBtrieve.btGetNext(0, 0)

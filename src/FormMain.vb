@@ -42,8 +42,8 @@ Namespace AvaTax_for_Sage_50
         ''' Windows Forms needs a single-threaded apartment for the UI thread.
         ''' </summary>
         <STAThread()>
-        Private Shared Sub Main()
-            Application.Run(New FormMain())
+        Friend Shared Sub Main()
+            Application.Run(FormMain)
         End Sub
 
         Private Sub SetTransactionState(State As Boolean)
@@ -283,7 +283,7 @@ Namespace AvaTax_for_Sage_50
         Private Sub Fsw_Changed(sender As Object, e As System.IO.FileSystemEventArgs) Handles Fsw.Changed
 
             Dim changetype = e.Name
-            Dim fname = gblCompanyPath & "\" & changetype
+            Dim fname = gblSage50CompanyPath & "\" & changetype
             Dim dLastWrite = System.IO.File.GetLastWriteTime(fname)
             MsgBox(fname & vbNewLine & dLastWrite)
 

@@ -256,7 +256,7 @@ Public Class FrmSelectTransaction
                                         ' with the AvaTax amount plus tax. Example: AvaTax 100.00
                                         ' + 8.25 = 108.25 against an accounting total of 108.25 is
                                         ' unchanged. The tax itself must match exactly.
-                                        If Math.Abs(AvataxList(j).totalAmount + AvataxList(j).totalTax - total) > 0.00001 _
+                                        If Math.Abs(AvataxList(j).totalAmount.Value + AvataxList(j).totalTax.Value - total) > 0.00001 _
                                             OrElse (AvataxList(j).totalTax <> AccountingSoftwareList(i).totalTax) Then
                                             ' A cancelled transaction keeps "Cancelled" even when
                                             ' the amounts differ.

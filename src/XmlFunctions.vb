@@ -250,6 +250,7 @@ Module XmlFunctions
                             gblSage50CompanyVersion = gblCompanyLookup(ndx).CompanyVersion
                             gblSage50LastTimestamp = gblCompanyLookup(ndx).LastTimestamp
                             gblCompanySelectedIndex = ndx
+                            PTVersion = PawCom2.PublicDefinitions.PeachtreeVersion(gblSage50CompanyPath)
                         End If
                     Next ndx
                 End If
@@ -506,7 +507,7 @@ Module XmlFunctions
                                 parentName = nodeName
                             ElseIf foundParent And nodeType = "Text" Then
                                 If parentName = "TaxCode" Then
-                                    gblAvaTaxTaxCodes(ndx).Code = nodeValue
+                                    gblAvaTaxTaxCodes(ndx).TaxCode = nodeValue
                                 ElseIf parentName = "Description" Then
                                     gblAvaTaxTaxCodes(ndx).Description = nodeValue
                                 End If
@@ -515,6 +516,7 @@ Module XmlFunctions
                     End While
                 Next ndx
             End If
+            gblNumberOfAvaTaxTaxCodeRecords = gblAvaTaxTaxCodes.Count
 
             xmltc.Close()
         Catch ex As Exception
@@ -539,7 +541,7 @@ Module XmlFunctions
                 For ndx As Integer = 0 To (gblAvaTaxTaxCodes.Count - 1)
                     xmltcw.WriteStartElement("TaxCodeRecord", "")
                     xmltcw.WriteStartElement("TaxCode", "")
-                    xmltcw.WriteString(gblAvaTaxTaxCodes(ndx).Code)
+                    xmltcw.WriteString(gblAvaTaxTaxCodes(ndx).TaxCode)
                     xmltcw.WriteEndElement()
                     xmltcw.WriteStartElement("Description", "")
                     xmltcw.WriteString(gblAvaTaxTaxCodes(ndx).Description)
