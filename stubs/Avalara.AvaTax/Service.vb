@@ -47,7 +47,7 @@ Friend Class Service
         End If
         If Not File.Exists(named) Then
             Directory.CreateDirectory(Path.GetDirectoryName(Path.GetFullPath(named)))
-            File.Copy(Path.Combine(Path.GetDirectoryName(GetType(Service).Assembly.Location), "AvaTaxSeed.xml"), named)
+            File.Copy(Path.Combine(Path.GetDirectoryName(New Uri(GetType(Service).Assembly.CodeBase).LocalPath), "AvaTaxSeed.xml"), named)
         End If
         Return named
     End Function
