@@ -107,7 +107,7 @@ Module AvalaraOperations
             If Result IsNot Nothing Then
                 T.MyStatus = Result.status.ToString
                 T.RestStatus = T.MyStatus
-                If i < Transactions.Count Then Transactions(i) = Result
+                If i < Transactions.Count AndAlso Transactions(i) IsNot Nothing Then Transactions(i).status = Result.status
                 Committed += 1
             End If
         Next

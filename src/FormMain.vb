@@ -370,7 +370,7 @@ Namespace AvaTax_for_Sage_50
 
             If gblAutoUpdate = True And Fsw.EnableRaisingEvents = False Then
                 FswPath(gblSage50CompanyPath)
-            ElseIf Fsw.EnableRaisingEvents = True Then
+            ElseIf gblAutoUpdate = False And Fsw.EnableRaisingEvents = True Then
                 Fsw.EnableRaisingEvents = False
             End If
 

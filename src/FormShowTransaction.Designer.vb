@@ -43,7 +43,7 @@ Partial Class FormShowTransaction
         Me.ListViewHeader.FullRowSelect = True
         Me.ListViewHeader.Location = New System.Drawing.Point(12, 12)
         Me.ListViewHeader.Name = "ListViewHeader"
-        Me.ListViewHeader.Size = New System.Drawing.Size(420, 420)
+        Me.ListViewHeader.Size = New System.Drawing.Size(340, 380)
         Me.ListViewHeader.TabIndex = 0
         Me.ListViewHeader.UseCompatibleStateImageBehavior = False
         Me.ListViewHeader.View = System.Windows.Forms.View.Details
@@ -51,20 +51,20 @@ Partial Class FormShowTransaction
         'ColumnField
         '
         Me.ColumnField.Text = "Field"
-        Me.ColumnField.Width = 150
+        Me.ColumnField.Width = 110
         '
         'ColumnValue
         '
         Me.ColumnValue.Text = "Value"
-        Me.ColumnValue.Width = 250
+        Me.ColumnValue.Width = 200
         '
         'ListViewLines
         '
         Me.ListViewLines.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me.ColumnLine, Me.ColumnItemCode, Me.ColumnDescription, Me.ColumnAmount, Me.ColumnTaxCode, Me.ColumnTax})
         Me.ListViewLines.FullRowSelect = True
-        Me.ListViewLines.Location = New System.Drawing.Point(444, 12)
+        Me.ListViewLines.Location = New System.Drawing.Point(364, 12)
         Me.ListViewLines.Name = "ListViewLines"
-        Me.ListViewLines.Size = New System.Drawing.Size(600, 420)
+        Me.ListViewLines.Size = New System.Drawing.Size(520, 380)
         Me.ListViewLines.TabIndex = 1
         Me.ListViewLines.UseCompatibleStateImageBehavior = False
         Me.ListViewLines.View = System.Windows.Forms.View.Details
@@ -77,31 +77,31 @@ Partial Class FormShowTransaction
         'ColumnItemCode
         '
         Me.ColumnItemCode.Text = "Item"
-        Me.ColumnItemCode.Width = 100
+        Me.ColumnItemCode.Width = 80
         '
         'ColumnDescription
         '
         Me.ColumnDescription.Text = "Description"
-        Me.ColumnDescription.Width = 170
+        Me.ColumnDescription.Width = 150
         '
         'ColumnAmount
         '
         Me.ColumnAmount.Text = "Amount"
-        Me.ColumnAmount.Width = 80
+        Me.ColumnAmount.Width = 70
         '
         'ColumnTaxCode
         '
         Me.ColumnTaxCode.Text = "Tax Code"
-        Me.ColumnTaxCode.Width = 80
+        Me.ColumnTaxCode.Width = 70
         '
         'ColumnTax
         '
         Me.ColumnTax.Text = "Tax"
-        Me.ColumnTax.Width = 80
+        Me.ColumnTax.Width = 60
         '
         'ButtonClose
         '
-        Me.ButtonClose.Location = New System.Drawing.Point(936, 443)
+        Me.ButtonClose.Location = New System.Drawing.Point(776, 403)
         Me.ButtonClose.Name = "ButtonClose"
         Me.ButtonClose.Size = New System.Drawing.Size(96, 24)
         Me.ButtonClose.TabIndex = 2
@@ -112,7 +112,7 @@ Partial Class FormShowTransaction
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.ClientSize = New System.Drawing.Size(1056, 480)
+        Me.ClientSize = New System.Drawing.Size(896, 440)
         Me.Controls.Add(Me.ButtonClose)
         Me.Controls.Add(Me.ListViewHeader)
         Me.Controls.Add(Me.ListViewLines)

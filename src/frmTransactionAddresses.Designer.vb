@@ -42,7 +42,7 @@ Partial Class frmTransactionAddresses
         Me.ListViewAddresses.FullRowSelect = True
         Me.ListViewAddresses.Location = New System.Drawing.Point(12, 12)
         Me.ListViewAddresses.Name = "ListViewAddresses"
-        Me.ListViewAddresses.Size = New System.Drawing.Size(860, 200)
+        Me.ListViewAddresses.Size = New System.Drawing.Size(780, 200)
         Me.ListViewAddresses.TabIndex = 0
         Me.ListViewAddresses.UseCompatibleStateImageBehavior = False
         Me.ListViewAddresses.View = System.Windows.Forms.View.Details
@@ -89,7 +89,7 @@ Partial Class frmTransactionAddresses
         '
         'ButtonClose
         '
-        Me.ButtonClose.Location = New System.Drawing.Point(764, 223)
+        Me.ButtonClose.Location = New System.Drawing.Point(684, 223)
         Me.ButtonClose.Name = "ButtonClose"
         Me.ButtonClose.Size = New System.Drawing.Size(96, 24)
         Me.ButtonClose.TabIndex = 1
@@ -100,7 +100,7 @@ Partial Class frmTransactionAddresses
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.ClientSize = New System.Drawing.Size(884, 260)
+        Me.ClientSize = New System.Drawing.Size(804, 260)
         Me.Controls.Add(Me.ButtonClose)
         Me.Controls.Add(Me.ListViewAddresses)
         Me.Name = "frmTransactionAddresses"

@@ -43,7 +43,7 @@ Partial Class frmTransactionLines
         Me.ListViewLines.FullRowSelect = True
         Me.ListViewLines.Location = New System.Drawing.Point(12, 12)
         Me.ListViewLines.Name = "ListViewLines"
-        Me.ListViewLines.Size = New System.Drawing.Size(860, 300)
+        Me.ListViewLines.Size = New System.Drawing.Size(780, 300)
         Me.ListViewLines.TabIndex = 0
         Me.ListViewLines.UseCompatibleStateImageBehavior = False
         Me.ListViewLines.View = System.Windows.Forms.View.Details
@@ -61,7 +61,7 @@ Partial Class frmTransactionLines
         'ColumnDescription
         '
         Me.ColumnDescription.Text = "Description"
-        Me.ColumnDescription.Width = 200
+        Me.ColumnDescription.Width = 150
         '
         'ColumnQuantity
         '
@@ -95,7 +95,7 @@ Partial Class frmTransactionLines
         '
         'ButtonClose
         '
-        Me.ButtonClose.Location = New System.Drawing.Point(764, 323)
+        Me.ButtonClose.Location = New System.Drawing.Point(684, 323)
         Me.ButtonClose.Name = "ButtonClose"
         Me.ButtonClose.Size = New System.Drawing.Size(96, 24)
         Me.ButtonClose.TabIndex = 1
@@ -106,7 +106,7 @@ Partial Class frmTransactionLines
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.ClientSize = New System.Drawing.Size(884, 360)
+        Me.ClientSize = New System.Drawing.Size(804, 360)
         Me.Controls.Add(Me.ButtonClose)
         Me.Controls.Add(Me.ListViewLines)
         Me.Name = "frmTransactionLines"

@@ -11,9 +11,18 @@ Public Class NotepadForm
                                        .Text = IO.File.ReadAllText(FileName).Replace(vbLf, vbCrLf).Replace(vbCr & vbCrLf, vbCrLf)})
     End Sub
 
+    ''' <summary>
+    ''' Mono drops the backslash of a Windows-style separator when it passes the path on, so where
+    ''' the path is not found a separator is put back after the longest folder that exists.
+    ''' </summary>
     <STAThread()>
     Shared Sub Main(Args As String())
-        Application.Run(New NotepadForm(Args(0)))
+        Dim FileName As String = Args(0)
+        For i As Integer = Args(0).Length - 1 To 1 Step -1
+            If IO.File.Exists(FileName) Then Exit For
+            If IO.Directory.Exists(Args(0).Substring(0, i)) Then FileName = IO.Path.Combine(Args(0).Substring(0, i), Args(0).Substring(i))
+        Next
+        Application.Run(New NotepadForm(FileName))
     End Sub
 End Class
 End Namespace
