@@ -22,6 +22,7 @@ Public MustInherit Class Fixture
             IO.File.Copy(file, Path.Combine(Company, Path.GetFileName(file)))
         Next
         Environment.SetEnvironmentVariable("AVATAX_STANDIN_DATA", Path.Combine(Folder, "AvaTaxData.xml"))
+        File.Delete(Path.Combine(Data_Path(), "AvaTax for Sage 50 US Edition (Peachtree) Data.xml"))
         gblSage50CompanyPath = Company
         gblSage50CompanyName = "Harbor Lane Supply Co."
         gblSage50CompanyCode = "HARBORLANE"
@@ -32,6 +33,8 @@ Public MustInherit Class Fixture
         gblAlwaysVerifyAddresses = False
         gblNumberOfItemTaxCodeRecords = 0
         gblNumberOfCustomerRecords = 0
+        gblNumberOfCompanyLookupRecords = 0
+        gblDevelopmentMode = False
         gblTransactions.Clear()
         gblAvalaraSecurityMethod = "AccountKey"
         gblAvalaraAccount = Account
@@ -102,6 +105,14 @@ Public MustInherit Class Fixture
 
     Public Sub Dispose() Implements IDisposable.Dispose
         gblLocalClient = Nothing
+        ' A form that sets FormMain.Cursor creates FormMain's default instance, which only the
+        ' running program would close: it is disposed here, before its finalizer could run.
+        Dim forms As Object = GetType(FormMain).Assembly.GetType("My.MyProject").GetProperty("Forms", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing)
+        Dim mainForm As Reflection.FieldInfo = forms.GetType().GetField("m_FormMain")
+        If mainForm.GetValue(forms) IsNot Nothing Then
+            CType(mainForm.GetValue(forms), Form).Dispose()
+            mainForm.SetValue(forms, Nothing)
+        End If
         Try
             Directory.Delete(Folder, True)
         Catch ex As IOException
