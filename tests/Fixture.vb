@@ -103,8 +103,11 @@ Public MustInherit Class Fixture
         Return seen
     End Function
 
-    Public Sub Dispose() Implements IDisposable.Dispose
+    Public Overridable Sub Dispose() Implements IDisposable.Dispose
         gblLocalClient = Nothing
+        For Each open As Form In Application.OpenForms.Cast(Of Form).ToList
+            open.Dispose()
+        Next
         ' A form that sets FormMain.Cursor creates FormMain's default instance, which only the
         ' running program would close: it is disposed here, before its finalizer could run.
         Dim forms As Object = GetType(FormMain).Assembly.GetType("My.MyProject").GetProperty("Forms", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing)

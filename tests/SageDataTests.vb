@@ -94,7 +94,8 @@ Public Class SageDataTests
         gblTotalOriginalTax = gblTotalTax
         gblTotalTax = 8
         gblSelectedTransaction.Amount = 228
-        ASR.UpdateSage50Tax()
+        ' The code's authority is found, so no message falls back to "AvaTax".
+        Assert.Empty(ClosingDialogs(Sub() ASR.UpdateSage50Tax()))
         Dim row As String = File.ReadAllLines(Path.Combine(Company, "JrnlRow.dat")).Last
         Assert.Equal({"102", "3", "3", "5", "-8", "4", "AVATAX", "AVATAX", "1002"},
                      row.Split(ControlChars.Tab).Where(Function(v, i) {0, 1, 2, 3, 6, 9, 13, 14, 15}.Contains(i)).ToArray)
