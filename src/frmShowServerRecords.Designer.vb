@@ -442,7 +442,7 @@ Partial Class frmShowServerRecords
         Me.Panel1.Name = "Panel1"
         Me.Panel1.Size = New System.Drawing.Size(224, 70)
         Me.Panel1.TabIndex = 25
-        Me.Panel1.Visible = False
+        Me.Panel1.Visible = True
         '
         'btnDeleteSelected
         '

@@ -19,13 +19,12 @@ Public Class frmShowServerRecords
     End Sub
 
     Private Sub BtnLines_Click(sender As Object, e As EventArgs) Handles btnLines.Click
-        Dim i As Integer
         Dim tm As TransactionModel
         Try
             ' SelectedItems(0) throws when no row is selected, and the general Catch turns that
-            ' into a message box.
-            i = lvTransactions.SelectedItems(0).Index
-            tm = AvataxTransactions.Item(i)
+            ' into a message box. The row is tied to its transaction by the ID in subitem 31, as the
+            ' list may be sorted.
+            tm = AvataxTransactions.First(Function(t) t.id = CLng(lvTransactions.SelectedItems(0).SubItems(31).Text))
             If tm.lines Is Nothing Then
                 MsgBox("No lines found")
                 Exit Sub
@@ -45,11 +44,9 @@ Public Class frmShowServerRecords
     End Sub
 
     Private Sub BtnAddresses_Click(sender As Object, e As EventArgs) Handles btnAddresses.Click
-        Dim i As Integer
         Dim tm As TransactionModel
         Try
-            i = lvTransactions.SelectedItems(0).Index
-            tm = AvataxTransactions.Item(i)
+            tm = AvataxTransactions.First(Function(t) t.id = CLng(lvTransactions.SelectedItems(0).SubItems(31).Text))
             If tm.addresses Is Nothing Then
                 MsgBox("No addresses found")
                 Exit Sub

@@ -88,7 +88,8 @@ Public MustInherit Class Fixture
         AddHandler closer.Tick, Sub()
                                     For Each open As Form In Application.OpenForms.Cast(Of Form).ToList
                                         If open.Modal Then
-                                            seen.Add(open.Text & ": " & String.Join(" | ", open.Controls.Cast(Of Control).Select(Function(c) c.Text)))
+                                            seen.Add(open.Text & ": " & String.Join(" | ", open.Controls.Cast(Of Control).Select(Function(c) If(TypeOf c Is ListView,
+                                                String.Join(" ", CType(c, ListView).Items.Cast(Of ListViewItem).SelectMany(Function(i) i.SubItems.Cast(Of ListViewItem.ListViewSubItem)).Select(Function(t) t.Text)), c.Text))))
                                             open.Close()
                                         End If
                                     Next

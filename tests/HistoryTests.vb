@@ -14,6 +14,7 @@ Public Class HistoryTests
         Dim found As Dictionary(Of String, TransactionModel) = Documents()
         Choose(found("1001"))
         Choose(found("1002"))
+        Choose(found("RC-501"))
         Dim results As New List(Of TransactionModel)
         AvalaraOperations.ComputeTaxes(results)
         AvalaraOperations.CommitTaxes(results)
@@ -36,6 +37,16 @@ Public Class HistoryTests
         Dim statuses As Dictionary(Of String, String) = InHistory(Function(h) h.btnVoidSelected, "1002")
         Assert.Equal("Committed", statuses("1001"))
         Assert.Equal("Cancelled", statuses("1002"))
+    End Sub
+
+    <Fact>
+    Public Sub AddressesAreThoseOfTheSelectedRowInTheSortedList()
+        Dim shown As New List(Of String)
+        InHistory(Function(h)
+                      shown = ClosingDialogs(Sub() h.btnAddresses.PerformClick())
+                      Return h.btnClose
+                  End Function, "1001")
+        Assert.Contains("Fresno", Assert.Single(shown))
     End Sub
 
     <Fact>
