@@ -11,7 +11,9 @@ Public Class SageDataTests
     Public Sub ListsEachAvaTaxDocumentOfTheOpenPeriodOnce()
         Dim found As Dictionary(Of String, TransactionModel) = Documents()
         ' Not listed: 1000 (another tax code), RC-502 (a payment, not a prepayment), 0998 (November).
-        Assert.Equal({"1001", "1002", "1003", "CM-1001", "SO-2001", "Q-3001", "RC-501"}, found.Keys.ToArray)
+        Assert.Equal({"1001", "1002", "1003", "1004", "CM-1001", "SO-2001", "PR-4001", "Q-3001", "RC-501"}, found.Keys.ToArray)
+        Assert.Equal("111:2:Sales from Proposal", found("1004").referenceCode)
+        Assert.Equal("112:3:Proposal", found("PR-4001").referenceCode)
         Assert.Equal("101:1:Sales Invoice", found("1001").referenceCode)
         Assert.Equal("104:1:Sales Credit Memo", found("CM-1001").referenceCode)
         Assert.Equal(DocumentType.ReturnInvoice, found("CM-1001").type)
