@@ -126,7 +126,8 @@ Public Class AvaTaxClient
     Public Function ListTaxCodesByCompany(companyId As Integer, filter As String, include As String, top As Integer?, skip As Integer?, orderBy As String) As FetchResult(Of TaxCodeModel)
         Return Service.Run(Client, "ListTaxCodesByCompany",
                            Function(s)
-                               If Not s.Data.Root.Elements("Company").Any(Function(c) CInt(c.@id) = companyId AndAlso c.@accountId = s.Authenticate(Client).@id) Then
+                               Dim account As XElement = s.Authenticate(Client)
+                               If Not s.Data.Root.Elements("Company").Any(Function(c) CInt(c.@id) = companyId AndAlso c.@accountId = account.@id) Then
                                    Throw Service.NotFound("Company not found.", "companyId")
                                End If
                                Return s.TaxCodes(Client, top, skip, orderBy)

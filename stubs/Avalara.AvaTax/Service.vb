@@ -137,13 +137,14 @@ Friend Class Service
     Friend Function Create(Who As Caller, Model As CreateTransactionModel) As TransactionModel
         Dim company As XElement = FindCompany(Who, Model.companyCode)
         Dim shipTo As AddressLocationInfo = Model.addresses?.shipTo
-        If shipTo Is Nothing OrElse Rate(shipTo.region) Is Nothing Then
+        Dim regionRate As XElement = If(shipTo Is Nothing, Nothing, Rate(shipTo.region))
+        If regionRate Is Nothing Then
             Throw Failure(ErrorCodeId.AddressRangeError, 300, "The ship-to address is not in a region that has a tax rate.", "addresses.shipTo")
         End If
-        Dim region As String = Rate(shipTo.region).@region
+        Dim region As String = regionRate.@region
         Dim exempt As Boolean = Data.Root.Elements("EntityUseCode").Any(Function(e) e.@code = Model.entityUseCode AndAlso CBool(e.@exempt)) OrElse
                                 Data.Root.Elements("Exemption").Any(Function(e) e.@number = Model.exemptionNo)
-        Dim percent As Decimal = Decimal.Parse(Rate(region).@rate, CultureInfo.InvariantCulture)
+        Dim percent As Decimal = Decimal.Parse(regionRate.@rate, CultureInfo.InvariantCulture)
         Dim tx As New TransactionModel With {.code = If(String.IsNullOrEmpty(Model.code), Guid.NewGuid.ToString, Model.code), .companyId = CInt(company.@id),
             .date = Model.date, .taxDate = Model.date, .paymentDate = Model.date, .type = Model.type.GetValueOrDefault(DocumentType.SalesOrder),
             .customerCode = Model.customerCode, .customerVendorCode = Model.customerCode, .customerUsageType = Model.entityUseCode,

@@ -335,8 +335,8 @@ Friend Class DataFile
     ''' </summary>
     Friend Function Ordered(Key As Short) As List(Of Dictionary(Of String, String))
         If Not KeySegments.ContainsKey(Key) Then Return New List(Of Dictionary(Of String, String))
-        Dim list As New List(Of Dictionary(Of String, String))(Rows)
-        Return list.OrderBy(Function(r) r, Comparer(Of Dictionary(Of String, String)).Create(Function(a, b) CompareRows(Key, a, b))).ThenBy(Function(r) Rows.IndexOf(r)).ToList
+        ' OrderBy is a stable sort, so records with equal keys keep their file order.
+        Return Rows.OrderBy(Function(r) r, Comparer(Of Dictionary(Of String, String)).Create(Function(a, b) CompareRows(Key, a, b))).ToList
     End Function
 
     Private Function CompareRows(Key As Short, A As Dictionary(Of String, String), B As Dictionary(Of String, String)) As Integer
