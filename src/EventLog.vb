@@ -12,7 +12,6 @@ Public Class EventLog
     ''' Each entry is an Entry element under the root Entries in Path\LogName.xml. Every read and
     ''' write reloads the whole file from disk.
     ''' </summary>
-    Private ReadOnly mEventLogCollection As New EventLogCollection
     Private ReadOnly mPath As String
     Private ReadOnly mFilename As String
 
@@ -76,6 +75,7 @@ Public Class EventLog
     ''' </summary>
     Friend Function Entries() As EventLogCollection
         Dim lLogEntries As XmlNodeList = GetDoc().GetElementsByTagName("Entry")
+        Dim logEntries As New EventLogCollection
         For iEntry As Integer = 0 To lLogEntries.Count - 1
             Dim entry As New EventLogEntry()
             entry.Index = lLogEntries(iEntry).ChildNodes.Item(0).InnerText.Trim()
@@ -87,9 +87,9 @@ Public Class EventLog
             ' RawData was written as UTF-16 text, so it is turned back into bytes with the same
             ' encoding.
             entry.RawData = System.Text.Encoding.Unicode.GetBytes(lLogEntries(iEntry).ChildNodes.Item(6).InnerText.Trim())
-            mEventLogCollection.Add(entry)
+            logEntries.Add(entry)
         Next iEntry
-        Return mEventLogCollection
+        Return logEntries
     End Function
 
     Friend Sub WriteEntry(ByVal Message As String)

@@ -662,7 +662,7 @@ Public Class LocalClient
             ' rawData is a shared field, overwritten by each logged error.
             rawData = UnicodeStringToBytes(Err.ToString)
             Dim errmessage As String = "Avatax error number " & Err.error.error.code & ":  " & Err.error.error.details(0).description
-            gblLocalEventLog.WriteEntry("QueryAccounts  error: " & errmessage, EventLogEntryType.Error, 0, 0, rawData)
+            gblLocalEventLog.WriteEntry(Title & " " & errmessage, EventLogEntryType.Error, 0, 0, rawData)
         Catch ex As Exception
             ShowEventLogError(Title, ex)
         End Try

@@ -29,6 +29,11 @@ Public Class ComputeTests
         ' 1002 had no tax row; one is inserted with the new tax.
         Dim taxRow() As String = File.ReadAllLines(Path.Combine(Company, "JrnlRow.dat")).Single(Function(l) l.StartsWith("102" & vbTab & "3" & vbTab)).Split(ControlChars.Tab)
         Assert.Equal({"5", "-8"}, {taxRow(3), taxRow(6)})
+        ' The ledger stays in balance: each account's Activity is its Debit plus its (negative) Credit.
+        For Each account As String In {"1", "2", "3", "4"}
+            Assert.Equal(CDec(Field("Chart.dat", "Index", account, "Debit(38)")) + CDec(Field("Chart.dat", "Index", account, "Credit(38)")),
+                         CDec(Field("Chart.dat", "Index", account, "Activity(38)")))
+        Next
     End Sub
 
     <Fact>
@@ -87,6 +92,23 @@ Public Class ComputeTests
         Assert.Equal("Changed", statuses("1002"))
         Assert.Equal("New", statuses("RC-501"))
         Assert.Equal("Calculate only", statuses("SO-2001"))
+    End Sub
+
+    <Fact>
+    Public Sub ClickingAColumnSortsAmountsAsNumbersAndNamesAsText()
+        Dim sorted As New List(Of String)
+        ClosingDialogs(Sub()
+                           Dim selecting As New FrmSelectTransaction
+                           selecting.Show()
+                           For Each column As Integer In {4, 4, 3}
+                               GetType(ListView).GetMethod("OnColumnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(selecting.lvTransactions, {New ColumnClickEventArgs(column)})
+                               sorted.Add(String.Join("|", selecting.lvTransactions.Items.Cast(Of ListViewItem).Select(Function(r) r.SubItems(column).Text)))
+                           Next
+                           selecting.Close()
+                       End Sub)
+        Assert.Equal("-43.00|60.00|75.00|80.00|90.00|150.00|165.00|200.00|220.00", sorted(0))
+        Assert.Equal("220.00|200.00|165.00|150.00|90.00|80.00|75.00|60.00|-43.00", sorted(1))
+        Assert.Equal({"Alder Home & Garden", "Birch Street Cafe", "Cedar Valley Nursery", "Dogwood Landscaping"}, sorted(2).Split("|"c).Distinct.ToArray)
     End Sub
 
 End Class

@@ -105,4 +105,19 @@ Public Class HistoryTests
         gblLocalEventLog = Nothing
     End Sub
 
+    <Fact>
+    Public Sub EventLogShowsEachEntryOnceHoweverOftenItIsOpened()
+        gblLocalEventLog = New AvaTax_for_Sage_50.EventLog(Company, gblEventLogName)
+        For Each message As String In {"first", "second", "third"}
+            gblLocalEventLog.WriteEntry(message)
+        Next
+        For opening As Integer = 1 To 3
+            Dim log As New FrmEventLog
+            log.Show()
+            Assert.Equal({"first", "second", "third"}, log.ListView_EventLog.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(3).Text).ToArray)
+            log.Close()
+        Next
+        gblLocalEventLog = Nothing
+    End Sub
+
 End Class

@@ -84,7 +84,7 @@ Public Class SageDataTests
         Assert.StartsWith("101" & vbTab & "0" & vbTab & "3" & vbTab & "0" & vbTab & "0" & vbTab & "2026-12-03" & vbTab & "167.25", rows(0))
         Assert.StartsWith("101" & vbTab & "4" & vbTab & "3" & vbTab & "5" & vbTab & "0" & vbTab & "2026-12-03" & vbTab & "-7.25", rows(4))
         Assert.Equal("1552.25", Field("Chart.dat", "Index", "1", "Debit(38)"))
-        Assert.Equal("2.75", Field("Chart.dat", "Index", "4", "Credit(38)"))
+        Assert.Equal("-7.25", Field("Chart.dat", "Index", "4", "Credit(38)"))
         Assert.Equal("167.25", Field("Customer.dat", "Index", "1", "Sales(38)"))
         Assert.Equal("1252.25", Field("Customer.dat", "Index", "1", "CurrentBalance"))
     End Sub
