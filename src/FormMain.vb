@@ -306,7 +306,7 @@ Namespace AvaTax_for_Sage_50
                 frmTransaction.ShowDialog()
                 frmTransaction.Dispose()
             Catch ex As Exception
-
+                MsgBox("Could not show the transaction:" & vbNewLine & ex.Message)
             End Try
 
         End Sub

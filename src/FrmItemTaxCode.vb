@@ -48,6 +48,8 @@ Public Class FrmItemTaxCode
             .HeaderStyle = ColumnHeaderStyle.None
             .FullRowSelect = True
             .Sorting = SortOrder.Ascending
+            ' Sorting moves the rows, so the item's code is found again by its text.
+            If SelectedItem >= 0 Then SelectedItem = .Items.Cast(Of ListViewItem).First(Function(i) i.Text = itemTaxCode).Index
 
             If SelectedItem >= 0 Then                 ' Selected item was previously selected
                 .Items.Item(SelectedItem).Selected = True

@@ -281,9 +281,9 @@ Public Class FrmSelectTransaction
 
             ' Sorts once by the first column, the document type, after all rows are added.
             lvTransactions.Sorting = SortOrder.Ascending
-            Cursor = Cursors.Default
 
         End If
+        Cursor = Cursors.Default
 
     End Sub
     Private Function LoadTransactionData(ByVal tm As Avalara.AvaTax.RestClient.TransactionModel, ByVal Status As String) As ListViewItem
@@ -400,7 +400,7 @@ Public Class FrmSelectTransaction
             lvItem.ForeColor = Drawing.Color.Red
         End If
         ' SelectedIndexChanged copies this Tag into SelectedNRecord.
-        lvItem.Tag = 0
+        lvItem.Tag = NRecord
 
         Return lvItem
 

@@ -46,7 +46,7 @@ Public Class LocalClient
                     rawData = UnicodeStringToBytes(ax.ToString)
                     gblLocalEventLog.WriteEntry("Creation of AvaTaxClient instance failed " & ax.Message, EventLogEntryType.Error, 0, 0, rawData)
                 Catch ex As Exception
-                    ShowEventLogError("creation error", ax)
+                    ShowEventLogError("creation error", ex)
                 End Try
             End If
             ShowAvataxError("Creating AvaTaxClient instance", ax)
@@ -128,11 +128,13 @@ Public Class LocalClient
         Try
             Return myClient.WithSecurity(accountId, licenseKey)
         Catch ax As AvaTaxError
-            Try
-                gblLocalEventLog.WriteEntry("   With failed: " & ax.Message, EventLogEntryType.Error)
-            Catch ex As Exception
-                ShowEventLogError("WithSecurity", ex)
-            End Try
+            If gblEventLogging Then
+                Try
+                    gblLocalEventLog.WriteEntry("   With failed: " & ax.Message, EventLogEntryType.Error)
+                Catch ex As Exception
+                    ShowEventLogError("WithSecurity", ex)
+                End Try
+            End If
             ShowAvataxError("WithSecurity", ax)
             Return Nothing
         End Try
@@ -599,9 +601,10 @@ Public Class LocalClient
             ShowAvataxError("Uncommit Transaction", axx)
             Return Nothing
         Catch ex As Exception
-            ' A non-AvaTax exception is shown and not rethrown. Execution falls through to the
-            ' exit log, and the method returns the Nothing still held in tx.
+            ' A non-AvaTax exception is shown and not rethrown, and the method returns Nothing
+            ' without logging success.
             MsgBox("UncommitTransaction error" & vbCrLf & ex.Message)
+            Return Nothing
         End Try
         If gblEventLogging Then
             Try

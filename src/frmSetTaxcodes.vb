@@ -72,7 +72,7 @@ Public Class frmSetTaxcodes
         ' to 1.
         lvPerCust = CInt(addrList.Count / 100)     ' alter timing intervals
         If lvPerCust = 0 Then lvPerCust = 1
-        ProgressBar1.Maximum = addrList.Count - 1
+        ProgressBar1.Maximum = Math.Max(addrList.Count - 1, 0)
         lvCount = 0
         LblStatus.Text = "Reading addresses from Sage50 . . ."
         LblStatus.Update()
@@ -147,10 +147,9 @@ Public Class frmSetTaxcodes
         Next
         sw.Stop()  'ver 10038
 
-        ' Seconds is the whole-second component (0 to 59). Loads under one second show only the
-        ' count.
-        If sw.Elapsed.Seconds > 0 Then       'ver 10038
-            LblStatus.Text = "Elapsed time = " & sw.Elapsed.Seconds.ToString & " seconds" & vbCrLf &
+        ' Whole seconds of the load, minutes included. Loads under one second show only the count.
+        If Int(sw.Elapsed.TotalSeconds) > 0 Then       'ver 10038
+            LblStatus.Text = "Elapsed time = " & Int(sw.Elapsed.TotalSeconds).ToString & " seconds" & vbCrLf &
                              ndxAddr & " addresses"
         Else
             ' ndxAddr counts every address read, including skipped ones, not the rows listed.
@@ -292,7 +291,7 @@ Public Class frmSetTaxcodes
             ' stored.
             ASR.UpdateCustomerTaxCodes(chgAddresses)
         Catch ex As Exception
-
+            MsgBox("Error changing tax codes:" & vbCrLf & ex.Message)
         End Try
 
         ' Reloading clears all checks and the combo.

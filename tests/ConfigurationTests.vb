@@ -88,4 +88,32 @@ Public Class ConfigurationTests
         gblLocalEventLog = Nothing
     End Sub
 
+    <Fact>
+    Public Sub AutoUpdateKeepsWatchingTheCompanyFolderOnceTheMainWindowIsUp()
+        Config.TabControl1.SelectedIndex = 5
+        Config.CheckBoxAutoUpdate.Checked = True
+        Config.ButtonSaveOptions.PerformClick()
+        Dim main As FormMain = Nothing
+        ClosingDialogs(Sub() main = New FormMain)
+        gblSage50CompanyPath = Company
+        main.Show()
+        Assert.True(main.Fsw.EnableRaisingEvents)
+        Assert.Equal(Company, main.Fsw.Path)
+        gblAutoUpdate = False
+    End Sub
+
+    <Fact>
+    Public Sub ItemTaxCodeDialogKeepsTheItemsCodeWhenTheListIsNotInOrder()
+        gblAvaTaxTaxCodes = {New AvaTaxTaxCode With {.TaxCode = "P0000000"}, New AvaTaxTaxCode With {.TaxCode = "FR"}, New AvaTaxTaxCode With {.TaxCode = "NT"}}
+        gblNumberOfAvaTaxTaxCodeRecords = 3
+        gblItemTaxCodes = {New ItemTaxCode With {.ItemID = "TROWEL", .TaxCode = "NT"}}
+        gblNumberOfItemTaxCodeRecords = 1
+        gblSelectedItemTaxCode = 0
+        Dim dialog As New FrmItemTaxCode
+        dialog.Show()
+        Assert.Equal("NT", dialog.lvItemTaxCode.SelectedItems(0).Text)
+        dialog.buttonOK.PerformClick()
+        Assert.Equal("NT", gblItemTaxCodes(0).TaxCode)
+    End Sub
+
 End Class

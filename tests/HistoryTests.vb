@@ -90,6 +90,27 @@ Public Class HistoryTests
     End Sub
 
     <Fact>
+    Public Sub SetTaxCodesOpensWithNoAddressesAndReportsAChangeItCouldNotWrite()
+        Dim addresses As String = Path.Combine(Company, "Address.dat")
+        Dim lines() As String = File.ReadAllLines(addresses)
+        File.WriteAllLines(addresses, lines.Take(1))
+        Dim form As New frmSetTaxcodes
+        form.Show()
+        Assert.Empty(form.lvTaxCodes.Items)
+        form.Close()
+        File.WriteAllLines(addresses, lines)
+        form = New frmSetTaxcodes
+        form.Show()
+        form.lvTaxCodes.Items(0).Checked = True
+        form.cbTaxCodes.Text = "CA-STATE"
+        ' With the company folder out of reach, both the change and the reload after it say so.
+        gblSage50CompanyPath = Path.Combine(Folder, "Unreachable")
+        Assert.Equal(2, ClosingDialogs(Sub() form.btnChangeTaxCodes.PerformClick()).Count)
+        Assert.Equal("AVATAX", form.lvTaxCodes.Items(0).SubItems(6).Text)
+        form.Close()
+    End Sub
+
+    <Fact>
     Public Sub EventLogListsTheCallsMadeAndClears()
         gblEventLogging = True
         gblLocalEventLog = New AvaTax_for_Sage_50.EventLog(Company, gblEventLogName)

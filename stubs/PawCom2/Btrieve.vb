@@ -18,6 +18,7 @@ Public Class Btrieve
     Friend Const NoPosition As Short = 8
     Friend Const FileNotFound As Short = 12
     Friend Const ReadOnlyFile As Short = 46
+    Friend Const FileLocked As Short = 85
 
     ' Key segments of each file: key number, then (field, type, offset) with type I4, I2 or S.
     Private Shared ReadOnly Keys As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase) From {
@@ -224,7 +225,14 @@ Public Class Btrieve
             If InTransaction Then
                 If Not HeldWrites.Contains(File) Then HeldWrites.Add(File)
             Else
-                File.Save()
+                Try
+                    File.Save()
+                Catch ex As UnauthorizedAccessException
+                    ' A file the user may not write keeps the records it has on disk, and the
+                    ' write fails.
+                    File.Refresh(True)
+                    Return FileLocked
+                End Try
             End If
         End SyncLock
         Return 0
