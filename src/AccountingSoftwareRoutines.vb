@@ -766,7 +766,7 @@ Class AccountingSoftwareRoutines
                         ' the matching ItemID. The search covers only the first
                         ' gblNumberOfItemTaxCodeRecords entries.
                         For i As Integer = 0 To gblNumberOfItemTaxCodeRecords - 1
-                            If gblItemTaxCodes(i).ItemID = myLineItems.ItemID Then
+                            If gblItemTaxCodes(i).ItemID = myLineItem.itemCode Then
                                 myLineItem.taxCode = gblItemTaxCodes(i).TaxCode
                                 Exit For
                             End If
@@ -795,6 +795,10 @@ Class AccountingSoftwareRoutines
                 Status = myBtrieve2.btGetNext(1, 0)     'get next record
             End If
         Loop
+        myBtrieve.btClose()
+        myBtrieve2.btClose()
+        myBtrieve3.btClose()
+        myBtrieve4.btClose()
         Return myLines
     End Function
 
@@ -1134,6 +1138,7 @@ Class AccountingSoftwareRoutines
         myCustomers = Nothing
         myBtrieve3 = Nothing
         myBtrieve.btClose()
+        myBtrieve2.btClose()
         myBtrieve = Nothing
         myJrnlHdr = Nothing
 
@@ -1675,7 +1680,7 @@ Class AccountingSoftwareRoutines
                 ' Only the name and address fields are written back. Every other company field is
                 ' saved with the value just read.
                 With CompanyData.Address
-                    myCompanyInfo.Name = .Name
+                    myCompanyInfo.CompanyName = .Name
                     myCompanyInfo.Address1 = .Address1
                     myCompanyInfo.Address2 = .Address2
                     myCompanyInfo.City = .City
@@ -1744,11 +1749,13 @@ Class AccountingSoftwareRoutines
                     ' status.
                     MsgBox("Sage50 Address updated successfully.")
                 Else
+                    myBtrieve.btClose()
                     Throw New Exception("Could Not update address in Sage50 Address.dat file.  Status=" & Status)
                 End If
                 newAddress = Nothing
                 myAddress = Nothing
             Else
+                myBtrieve.btClose()
                 Throw New Exception("Could not find original address in Sage50 Address.dat file.  Status=" & Status)
             End If
             myBtrieve.btClose()
@@ -1981,7 +1988,11 @@ Class AccountingSoftwareRoutines
                 If Status = bts.OK Then
                     myJournalHdr.PaidOnInvoice = CDbl(CDec(myJournalHdr.PaidOnInvoice) - IneligAmount)
                     Status = myBtrieve.btUpdate(1, 0)
+                    If Not Status = bts.OK Then Revised = True
                 End If
+                ' The header read back, so the checks below see this document and not the other one.
+                myBtrieve.SetKeyInt32(gblSelectedTransaction.NRecord, 0)
+                If Not myBtrieve.btGetEqual(1, 0) = bts.OK Then Revised = True
             End If
         End If
 
@@ -2022,6 +2033,7 @@ Class AccountingSoftwareRoutines
             Status = myBtrieve1.btInsert(0)
             If Not Status = bts.OK Then
                 WarningMsgBox("Insert of new tax line failed. Status = " & Status)
+                Revised = True
             End If
         End If
 
@@ -2195,11 +2207,13 @@ Class AccountingSoftwareRoutines
                 If Status = bts.OK Then
                     MsgBox("Sage50 Address updated successfully.")
                 Else
+                    myBtrieve.btClose()
                     Throw New Exception("Could Not update address in Sage50 Address.dat file.  Status=" & Status)
                 End If
                 newAddress = Nothing
                 myAddress = Nothing
             Else
+                myBtrieve.btClose()
                 Throw New Exception("Could not find original address in Sage50 Address.dat file.  Status=" & Status)
             End If
             myBtrieve.btClose()

@@ -317,6 +317,7 @@ Module XmlFunctions
             End If
         Catch ex As Exception
             MsgBox("Could not read AvaTax for Sage 50 US Edition (Peachtree) Data.xml: " & ex.Message)
+            If xmlr IsNot Nothing Then xmlr.Close()
             ' Any failure while reading rewrites the file from the globals as they are at that
             ' point, including values already read before the failure.
             CreateXmlGeneralData()
@@ -521,7 +522,8 @@ Module XmlFunctions
             xmltc.Close()
         Catch ex As Exception
             MsgBox("Could not read AvaTaxTaxCodes.xml: " & ex.Message)
-            CreateXmlGeneralData()
+            If xmltc IsNot Nothing Then xmltc.Close()
+            CreateXmlTaxCodes()
         End Try
     End Sub
 
@@ -840,7 +842,7 @@ Module XmlFunctions
         Dim parentName As String
         Dim eof As Boolean
 
-        If gblSage50CompanyPath <> "\" Then
+        If gblSage50CompanyPath <> "" Then
             Try
                 If File.Exists(gblSage50CompanyPath & "\" & ShipOptionFilename) Then
                     xmlso = New XmlTextReader(gblSage50CompanyPath & "\" & ShipOptionFilename)

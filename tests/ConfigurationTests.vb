@@ -35,6 +35,11 @@ Public Class ConfigurationTests
         Config.TextBoxKey.Text = "0000"
         Config.ButtonTestConnection.PerformClick()
         Assert.EndsWith("not authenticated.", Config.LabelConnectionResult.Text)
+        ' A password that does not decrypt is reported, and the file is written again whole.
+        File.WriteAllText(Path.Combine(Data_Path(), "AvaTax for Sage 50 US Edition (Peachtree) Data.xml"), Text.RegularExpressions.Regex.Replace(Settings(), "<Password>\w*</Password>", "<Password>ZZ</Password>"))
+        Assert.Single(ClosingDialogs(Sub() ReadXMLGeneralData()))
+        Assert.Contains("<Account>2000134479</Account>", Settings())
+        Assert.Empty(ClosingDialogs(Sub() ReadXMLGeneralData()))
     End Sub
 
     <Fact>

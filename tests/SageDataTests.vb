@@ -61,6 +61,12 @@ Public Class SageDataTests
         Assert.Equal({100D, 50D, 10D}, lines.Select(Function(l) l.amount).ToArray)
         Assert.Equal({2D, 1D, 1D}, lines.Select(Function(l) l.quantity).ToArray)
         Assert.Equal({"O0000000", "O0000000", "FR"}, lines.Select(Function(l) l.taxCode).ToArray)
+        ' A line with no item takes no code from the item of the line before it.
+        gblItemTaxCodes = {New ItemTaxCode With {.ItemID = "TROWEL", .TaxCode = "NT"}}
+        gblNumberOfItemTaxCodeRecords = 1
+        Dim rows As String = Path.Combine(Company, "JrnlRow.dat")
+        File.WriteAllText(rows, File.ReadAllText(rows).Replace("-1" & vbTab & "2" & vbTab & "2" & vbTab, "-1" & vbTab & "2" & vbTab & "0" & vbTab))
+        Assert.Equal({"NT", "O0000000", "FR"}, ASR.GetTransactionLines(101).Select(Function(l) l.taxCode).ToArray)
         ' A credit memo's rows hold debits, so its amounts come out negative for a return.
         Dim returned As LineItemModel = ASR.GetTransactionLines(104).Single
         Assert.Equal(-40D, returned.amount)
@@ -87,6 +93,23 @@ Public Class SageDataTests
         Assert.Equal("-7.25", Field("Chart.dat", "Index", "4", "Credit(38)"))
         Assert.Equal("167.25", Field("Customer.dat", "Index", "1", "Sales(38)"))
         Assert.Equal("1252.25", Field("Customer.dat", "Index", "1", "CurrentBalance"))
+    End Sub
+
+    <Fact>
+    Public Sub UpdateOfACreditMemoAppliedToAnInvoiceKeepsToTheMemosLedgerSide()
+        Dim rows As String = Path.Combine(Company, "JrnlRow.dat")
+        File.WriteAllText(rows, File.ReadAllText(rows).Replace("2026-12-10" & vbTab & "3" & vbTab & "3" & vbTab & "0" & vbTab & "4" & vbTab & "0" & vbTab & "0",
+                                                               "2026-12-10" & vbTab & "3" & vbTab & "3" & vbTab & "0" & vbTab & "4" & vbTab & "0" & vbTab & "101"))
+        gblSelectedTransaction = Choose(Documents()("CM-1001"))
+        ASR.GetAmountAndTax()
+        gblTotalOriginalTax = gblTotalTax
+        gblTotalTax = -4
+        gblSelectedTransaction.Amount = -44
+        ASR.UpdateSage50Tax()
+        Assert.Equal("1", Field("JrnlHdr.dat", "NRecord", "101", "PaidOnInvoice"))
+        Assert.Equal("1551", Field("Chart.dat", "Index", "1", "Debit(38)"))
+        Assert.Equal("-6", Field("Chart.dat", "Index", "4", "Credit(38)"))
+        Assert.Equal("-44", Field("Customer.dat", "Index", "1", "LastInvoiceAmount"))
     End Sub
 
     <Fact>

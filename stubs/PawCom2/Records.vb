@@ -637,10 +637,13 @@ Public Class CompanyInformation
         h = Btrieve.Bound(ThreadIndex)
     End Sub
 
-    Public ReadOnly Property CompanyName As String
+    Public Property CompanyName As String
         Get
             Return h.Text("CompanyName")
         End Get
+        Set(value As String)
+            h.SetText("CompanyName", value)
+        End Set
     End Property
 
     Public Property Name As String
