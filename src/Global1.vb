@@ -40,7 +40,7 @@ Module Global1
     Public Const gblPluginVersion As String = "1.0"
     Public Const gblEventLogName As String = "AvaTaxEventLog"
     ' The skip of the company query, so the list starts at the first company.
-    Public Const osAddressAddr1 As Integer = 0
+    Public Const CompanyQuerySkip As Integer = 0
 
     ' Company selection
     Public gblSage50CompanyPath As String = ""

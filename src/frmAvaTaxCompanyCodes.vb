@@ -32,7 +32,7 @@ Public Class frmAvaTaxCompanyCodes
 
         ' The service returns companies ordered by company code, and Sorting None on the list
         ' keeps that order.
-        lResult = gblLocalClient.QueryCompanies(Nothing, Nothing, Nothing, CInt(osAddressAddr1), "companyCode ASC")
+        lResult = gblLocalClient.QueryCompanies(Nothing, Nothing, Nothing, CompanyQuerySkip, "companyCode ASC")
         ' Return is needed because Close does not stop this handler, and the next line would
         ' dereference the missing result.
         If lResult Is Nothing Then
