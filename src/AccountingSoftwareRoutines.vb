@@ -14,7 +14,7 @@ Class AccountingSoftwareRoutines
     ''' by literal name do not use it.
     ''' </summary>
     Private _ptf As ptf = New ptf 'a type that contains all the names of the files used in the .dat files
-    Public Property Ptf1 As ptf
+    Public Property Ptf As ptf
         Get
             Return _ptf
         End Get
@@ -39,7 +39,7 @@ Class AccountingSoftwareRoutines
         i = 0
 
         'open the customers data file and make an array of customer id's
-        Status = myBtrieve.btOpen(gblSage50CompanyPath & "\" & Ptf1.Customer, -2S)
+        Status = myBtrieve.btOpen(gblSage50CompanyPath & "\" & Ptf.Customer, -2S)
         If Status = bts.OK Then
             myCustomers.Initialize(myBtrieve.ThreadIndex)
             ' The array is sized to the record count, and gblNumberOfCustomerRecords holds how
@@ -71,7 +71,7 @@ Class AccountingSoftwareRoutines
         Dim i As Integer
         i = 0
 
-        Status = myBtrieve.btOpen(gblSage50CompanyPath & "\" & Ptf1.LineItem, -2S)
+        Status = myBtrieve.btOpen(gblSage50CompanyPath & "\" & Ptf.LineItem, -2S)
         If Status = bts.OK Then
             myLineItems.Initialize(myBtrieve.ThreadIndex)
             ' The array is sized to every item, but only active items whose ItemClass is not 2 are
@@ -108,10 +108,10 @@ Class AccountingSoftwareRoutines
         gblTotalAmount = 0
         gblTotalTax = 0
         'open the JrnlHdr.dat and JrnlRow.dat data files
-        Status = myBtrieve.btOpen(gblSage50CompanyPath & "\" & Ptf1.JrnlHdr, -2S)
+        Status = myBtrieve.btOpen(gblSage50CompanyPath & "\" & Ptf.JrnlHdr, -2S)
         If Status = bts.OK Then
             'open the JrnlRow.dat file
-            Status = myBtrieve2.btOpen(gblSage50CompanyPath & "\" & Ptf1.JrnlRow, -2S)
+            Status = myBtrieve2.btOpen(gblSage50CompanyPath & "\" & Ptf.JrnlRow, -2S)
             If Status = bts.OK Then
                 'initialize the objects
                 myJrnlHdr.Initialize(myBtrieve.ThreadIndex)
@@ -167,7 +167,7 @@ Class AccountingSoftwareRoutines
         Dim myCustomers As New PawCom2.Customers
 
         Dim CustomerName As String
-        myBtrieve.btOpen(gblSage50CompanyPath & "\" & Ptf1.Customer, -2S)
+        myBtrieve.btOpen(gblSage50CompanyPath & "\" & Ptf.Customer, -2S)
         myCustomers.Initialize(myBtrieve.ThreadIndex)
 
         myBtrieve.SetKeyInt32(CustomerIndex, 0)
@@ -202,7 +202,7 @@ Class AccountingSoftwareRoutines
         End If
 
         'open the general.dat file and find the current period start and end date
-        Status = myBtrieve.btOpen(gblSage50CompanyPath & "\" & Ptf1.General, 0)
+        Status = myBtrieve.btOpen(gblSage50CompanyPath & "\" & Ptf.General, 0)
         If Status = bts.OK Then
             myGeneralDetail.Initialize(myBtrieve.ThreadIndex)
             ' The period dates live in the General record keyed by int16 4 on key 0. GetPeriod
@@ -250,7 +250,7 @@ Class AccountingSoftwareRoutines
         End If
 
         'Open the General.dat file and get the General Data record
-        Status = myBtrieve.btOpen(gblSage50CompanyPath & "\" & Ptf1.General, 0)
+        Status = myBtrieve.btOpen(gblSage50CompanyPath & "\" & Ptf.General, 0)
         If Status = bts.OK Then
             myGeneralData.Initialize(myBtrieve.ThreadIndex)
             myBtrieve.SetKeyInt16(4, 0)
@@ -303,7 +303,7 @@ Class AccountingSoftwareRoutines
 
         Dim SalesRep As String = ""
         'open the employee data file and read the Employee ID
-        If myBtrieve.btOpen(gblSage50CompanyPath & "\" & Ptf1.Employee, -2S) = bts.OK Then
+        If myBtrieve.btOpen(gblSage50CompanyPath & "\" & Ptf.Employee, -2S) = bts.OK Then
             myEmployee.Initialize(myBtrieve.ThreadIndex)
             myBtrieve.SetKeyInt32(EmployeeIndex, 0)
             If myBtrieve.btGetEqual(4, 0) = bts.OK Then
@@ -324,7 +324,7 @@ Class AccountingSoftwareRoutines
         Dim myJrnlHdr As New JrnlHdr
 
         'open the JrnlHdr.dat data file
-        Dim Status As Integer = myBtrieve.btOpen(gblSage50CompanyPath & "\" & Ptf1.JrnlHdr, -2S)
+        Dim Status As Integer = myBtrieve.btOpen(gblSage50CompanyPath & "\" & Ptf.JrnlHdr, -2S)
         ' Returns Nothing after a warning when the header cannot be read, so callers must check
         ' for Nothing before use.
         If Status <> bts.OK Then
@@ -441,7 +441,7 @@ Class AccountingSoftwareRoutines
         End If
 
         'open the general.dat file
-        If myBtrieve.btOpen(gblSage50CompanyPath & "\" & Ptf1.General, -2S) <> bts.OK Then Exit Sub
+        If myBtrieve.btOpen(gblSage50CompanyPath & "\" & Ptf.General, -2S) <> bts.OK Then Exit Sub
 
         myDefaultShipMethod.Initialize(myBtrieve.ThreadIndex)
         ' The ten ship method names are stored in the General record keyed by int16 7.
@@ -475,7 +475,7 @@ Class AccountingSoftwareRoutines
         Dim myJrnlHdr As New JrnlHdr
 
         'open the JrnlHdr.dat data file
-        Dim Status As Integer = myBtrieve.btOpen(gblSage50CompanyPath & "\" & Ptf1.JrnlHdr, -2S)
+        Dim Status As Integer = myBtrieve.btOpen(gblSage50CompanyPath & "\" & Ptf.JrnlHdr, -2S)
         If Status <> bts.OK Then
             WarningMsgBox("Could not open JrnlHdr.dat file.  Status = " & Status)
             Return Nothing
@@ -553,7 +553,7 @@ Class AccountingSoftwareRoutines
         Dim myBtrieve2 As New Btrieve
         Dim mySalesTaxCode As New PawCom2.SalesTaxCode
 
-        If myBtrieve2.btOpen(gblSage50CompanyPath & "\" & Ptf1.SalesTaxCode, -2S) = bts.OK Then
+        If myBtrieve2.btOpen(gblSage50CompanyPath & "\" & Ptf.SalesTaxCode, -2S) = bts.OK Then
             mySalesTaxCode.Initialize(myBtrieve2.ThreadIndex)
             ' Tax codes are looked up as null-terminated strings whose length includes the
             ' terminator, so "AVATAX" is sent as 7 characters.
@@ -585,7 +585,7 @@ Class AccountingSoftwareRoutines
         End If
 
         ' opens the tax account data file
-        If myBtrieve.btOpen(gblSage50CompanyPath & "\" & Ptf1.TaxAuthority, -2S) = bts.OK Then
+        If myBtrieve.btOpen(gblSage50CompanyPath & "\" & Ptf.TaxAuthority, -2S) = bts.OK Then
 
             myTaxAuthority.Initialize(myBtrieve.ThreadIndex)
             'finds the account number and if it exists
@@ -620,25 +620,25 @@ Class AccountingSoftwareRoutines
         Dim myBtrieve4 As New Btrieve
         Dim myChart As New Chart
 
-        Dim Status As Integer = myBtrieve.btOpen(gblSage50CompanyPath & "\" & Ptf1.JrnlHdr, 0)
+        Dim Status As Integer = myBtrieve.btOpen(gblSage50CompanyPath & "\" & Ptf.JrnlHdr, 0)
         If Status <> bts.OK Then
             WarningMsgBox("Could not access Sage50 company JrnlHdr file.  Computation aborted." & vbNewLine & "Status = " & Status)
             Return Nothing
         End If
-        Status = myBtrieve2.btOpen(gblSage50CompanyPath & "\" & Ptf1.JrnlRow, -2S)
+        Status = myBtrieve2.btOpen(gblSage50CompanyPath & "\" & Ptf.JrnlRow, -2S)
         If Status <> bts.OK Then
             WarningMsgBox("Could not access Sage50 company JrnlRow file.  Computation aborted." & vbNewLine & "Status = " & Status)
             myBtrieve.btClose()
             Return Nothing
         End If
-        Status = myBtrieve3.btOpen(gblSage50CompanyPath & "\" & Ptf1.LineItem, -2S)
+        Status = myBtrieve3.btOpen(gblSage50CompanyPath & "\" & Ptf.LineItem, -2S)
         If Status <> bts.OK Then
             WarningMsgBox("Could not access Sage50 company LineItem file.  Computation aborted." & vbNewLine & "Status = " & Status)
             myBtrieve2.btClose()
             myBtrieve.btClose()
             Return Nothing
         End If
-        Status = myBtrieve4.btOpen(gblSage50CompanyPath & "\" & Ptf1.Chart, -2S)
+        Status = myBtrieve4.btOpen(gblSage50CompanyPath & "\" & Ptf.Chart, -2S)
         If Status <> bts.OK Then
             WarningMsgBox("Could not access Sage50 company Chart file.  Computation aborted." & vbNewLine & "Status = " & Status)
             myBtrieve3.btClose()
@@ -833,16 +833,16 @@ Class AccountingSoftwareRoutines
 
         'open All data files
         AddDebugLine("  Open Sage50 data files")
-        i = myBtrieve.btOpen(gblSage50CompanyPath & "\" & Ptf1.JrnlHdr, 0)
+        i = myBtrieve.btOpen(gblSage50CompanyPath & "\" & Ptf.JrnlHdr, 0)
         If i <> bts.OK Then
             MsgBox("Could not open JrnlHdr.dat file.  Status = " & i)
             Return Nothing
         End If
         'initialize the object.
         myJrnlHdr.Initialize(myBtrieve.ThreadIndex)
-        i = myBtrieve2.btOpen(gblSage50CompanyPath & "\" & Ptf1.JrnlRow, -2S)
+        i = myBtrieve2.btOpen(gblSage50CompanyPath & "\" & Ptf.JrnlRow, -2S)
         myJrnlRow.Initialize(myBtrieve2.ThreadIndex)
-        i = myBtrieve3.btOpen(gblSage50CompanyPath & "\" & Ptf1.Customer, -2S)
+        i = myBtrieve3.btOpen(gblSage50CompanyPath & "\" & Ptf.Customer, -2S)
         myCustomers.Initialize(myBtrieve3.ThreadIndex)
 
         'now find All transactions 
@@ -1159,7 +1159,7 @@ Class AccountingSoftwareRoutines
         Dim myJrnlHdr As New JrnlHdr
 
         'open the JrnlHdr.dat data file
-        Dim Status As Integer = myBtrieve.btOpen(gblSage50CompanyPath & "\" & Ptf1.JrnlHdr, -2S)
+        Dim Status As Integer = myBtrieve.btOpen(gblSage50CompanyPath & "\" & Ptf.JrnlHdr, -2S)
         If Status = bts.OK Then
             myJrnlHdr.Initialize(myBtrieve.ThreadIndex)
             'read the Journal Hdr record for this transaction
@@ -1187,7 +1187,7 @@ Class AccountingSoftwareRoutines
         Dim ErrMsg As String = ""
 
         'open the company information data file
-        Status = myBtrieve.btOpen(gblSage50CompanyPath & "\" & Ptf1.CompanyInformation, -2S)
+        Status = myBtrieve.btOpen(gblSage50CompanyPath & "\" & Ptf.CompanyInformation, -2S)
         If Status = bts.OK Then
 
             'read the Sage 50 record
@@ -1221,7 +1221,7 @@ Class AccountingSoftwareRoutines
             myCompanyInfo = Nothing
             myBtrieve.btClose()
         Else
-            ErrMsg = "Could not open " & Ptf1.CompanyInformation & ".  Status = " & Status
+            ErrMsg = "Could not open " & Ptf.CompanyInformation & ".  Status = " & Status
         End If
         myBtrieve = Nothing
         If ErrMsg <> "" Then
@@ -1343,7 +1343,7 @@ Class AccountingSoftwareRoutines
         Dim ErrMsg As String = ""
 
         'Open the customer data file and get a list of all of the customers
-        Status = myBtrieve.btOpen(gblSage50CompanyPath & "\" & Ptf1.Customer, 0)
+        Status = myBtrieve.btOpen(gblSage50CompanyPath & "\" & Ptf.Customer, 0)
         If Status = bts.OK Then
             myCustomers.Initialize(myBtrieve.ThreadIndex)
             Status = myBtrieve.btGetFirst(0, 0)
@@ -1358,7 +1358,7 @@ Class AccountingSoftwareRoutines
             Loop
             myBtrieve.btClose()
         Else
-            ErrMsg = "Could not open " & Ptf1.Customer & ". Status = " & Status
+            ErrMsg = "Could not open " & Ptf.Customer & ". Status = " & Status
         End If
         If ErrMsg <> "" Then
             Throw New SystemException(ErrMsg)
@@ -1379,7 +1379,7 @@ Class AccountingSoftwareRoutines
         Dim ErrMsg As String = ""
         Dim Status As Integer
         Dim RetVal As New List(Of Sage50LineItemModel)
-        Status = myBtrieve.btOpen(gblSage50CompanyPath & "\" & Ptf1.LineItem, 0)
+        Status = myBtrieve.btOpen(gblSage50CompanyPath & "\" & Ptf.LineItem, 0)
         If Status = bts.OK Then
             myLineItems.Initialize(myBtrieve.ThreadIndex)
             Status = myBtrieve.btGetFirst(0, 0)
@@ -1396,7 +1396,7 @@ Class AccountingSoftwareRoutines
             Loop
             myBtrieve.btClose()
         Else
-            ErrMsg = "Could not open " & Ptf1.LineItem & " status=" & Status
+            ErrMsg = "Could not open " & Ptf.LineItem & " status=" & Status
         End If
 
         If ErrMsg <> "" Then
@@ -1451,7 +1451,7 @@ Class AccountingSoftwareRoutines
         'loads the tax codes from the Sage 50 data files
 
         'get the current tax codes
-        Status = myBtrieve.btOpen(gblSage50CompanyPath & "\" & Ptf1.SalesTaxCode, -2S)
+        Status = myBtrieve.btOpen(gblSage50CompanyPath & "\" & Ptf.SalesTaxCode, -2S)
         If Status = bts.OK Then
             myTaxCode.Initialize(myBtrieve.ThreadIndex)
             Status = myBtrieve.btGetFirst(0, 0)
@@ -1539,7 +1539,7 @@ Class AccountingSoftwareRoutines
         Dim ErrMsg As String = ""
 
         'Open the vendor data file and get a list of all of the vendors
-        Status = myBtrieve.btOpen(gblSage50CompanyPath & "\" & Ptf1.Vendor, 0)
+        Status = myBtrieve.btOpen(gblSage50CompanyPath & "\" & Ptf.Vendor, 0)
         If Status = bts.OK Then
             myVendors.Initialize(myBtrieve.ThreadIndex)
             Status = myBtrieve.btGetFirst(0, 0)
@@ -1554,7 +1554,7 @@ Class AccountingSoftwareRoutines
             Loop
             myBtrieve.btClose()
         Else
-            ErrMsg = "Could not open " & Ptf1.Vendor & ". Status = " & Status
+            ErrMsg = "Could not open " & Ptf.Vendor & ". Status = " & Status
         End If
         If ErrMsg <> "" Then
             Throw New SystemException(ErrMsg)
@@ -1577,12 +1577,12 @@ Class AccountingSoftwareRoutines
         Dim NewInvoiceNumber As String = ""
 
         'find the jrnlhdr from the JrnlHdr.Dat data file
-        Status = myBtrieve2.btOpen(gblSage50CompanyPath & "\" & Ptf1.JrnlHdr, -2S)
+        Status = myBtrieve2.btOpen(gblSage50CompanyPath & "\" & Ptf.JrnlHdr, -2S)
         If Not Status = bts.OK Then
             Return NewInvoiceNumber
         End If
 
-        Status = myBtrieve.btOpen(gblSage50CompanyPath & "\" & Ptf1.General, 0)
+        Status = myBtrieve.btOpen(gblSage50CompanyPath & "\" & Ptf.General, 0)
         If Not Status = bts.OK Then
             myBtrieve2.btClose()
             Return NewInvoiceNumber
@@ -1631,7 +1631,7 @@ Class AccountingSoftwareRoutines
         Dim myAddress As New Addresses
 
         'open the address data file
-        Dim Status As Short = myBtrieve.btOpen(gblSage50CompanyPath & "\" & Ptf1.Address, 0)
+        Dim Status As Short = myBtrieve.btOpen(gblSage50CompanyPath & "\" & Ptf.Address, 0)
         If Not Status = bts.OK Then
             Throw New Exception("Could not update customer tax code.  Status=" & Status)
         End If
@@ -1670,7 +1670,7 @@ Class AccountingSoftwareRoutines
         Dim Status As Integer, ErrMsg As String = ""
 
         'open the company information data file
-        Status = myBtrieve.btOpen(gblSage50CompanyPath & "\" & Ptf1.CompanyInformation, 0)
+        Status = myBtrieve.btOpen(gblSage50CompanyPath & "\" & Ptf.CompanyInformation, 0)
         If Status = bts.OK Then
 
             'read the Sage 50 record
@@ -1703,7 +1703,7 @@ Class AccountingSoftwareRoutines
             myBtrieve.btClose()
             myCompanyInfo = Nothing
         Else
-            ErrMsg = "Could not open " & Ptf1.CompanyInformation & ".  Status = " & Status
+            ErrMsg = "Could not open " & Ptf.CompanyInformation & ".  Status = " & Status
         End If
         myBtrieve = Nothing
         If ErrMsg <> "" Then Throw New SystemException(ErrMsg)
@@ -1792,23 +1792,23 @@ Class AccountingSoftwareRoutines
         'open the Data files: JrnlHdr.dat, JrnlRow.dat and Chart.dat data files and initialize the objects
         'sales order, Quote, or Invoice.
         AddDebugLine("  Open Sage 50 Files: JrnlHdr, JrnlRow, Chart, Customer")
-        Status = myBtrieve.btOpen(gblSage50CompanyPath & "\" & Ptf1.JrnlHdr, 0)
+        Status = myBtrieve.btOpen(gblSage50CompanyPath & "\" & Ptf.JrnlHdr, 0)
         If Not Status = bts.OK Then
-            WarningMsgBox("Could not open " & Ptf1.JrnlHdr & "  Status=" & Status)
+            WarningMsgBox("Could not open " & Ptf.JrnlHdr & "  Status=" & Status)
             myBtrieve = Nothing
             Exit Sub
         End If
-        Status = myBtrieve1.btOpen(gblSage50CompanyPath & "\" & Ptf1.JrnlRow, 0)
+        Status = myBtrieve1.btOpen(gblSage50CompanyPath & "\" & Ptf.JrnlRow, 0)
         If Not Status = bts.OK Then
-            WarningMsgBox("Could not open " & Ptf1.JrnlRow & "  Status=" & Status)
+            WarningMsgBox("Could not open " & Ptf.JrnlRow & "  Status=" & Status)
             myBtrieve.btClose()
             myBtrieve = Nothing
             myBtrieve1 = Nothing
             Exit Sub
         End If
-        Status = myBtrieve2.btOpen(gblSage50CompanyPath & "\" & Ptf1.Chart, 0)
+        Status = myBtrieve2.btOpen(gblSage50CompanyPath & "\" & Ptf.Chart, 0)
         If Not Status = bts.OK Then
-            WarningMsgBox("Could not open " & Ptf1.Chart & "  Status=" & Status)
+            WarningMsgBox("Could not open " & Ptf.Chart & "  Status=" & Status)
             myBtrieve.btClose()
             myBtrieve = Nothing
             myBtrieve1.btClose()
@@ -1816,9 +1816,9 @@ Class AccountingSoftwareRoutines
             myBtrieve2 = Nothing
             Exit Sub
         End If
-        Status = myBtrieve4.btOpen(gblSage50CompanyPath & "\" & Ptf1.Customer, 0)
+        Status = myBtrieve4.btOpen(gblSage50CompanyPath & "\" & Ptf.Customer, 0)
         If Not Status = bts.OK Then
-            WarningMsgBox("Could not open " & Ptf1.Customer & "  Status = " & Status)
+            WarningMsgBox("Could not open " & Ptf.Customer & "  Status = " & Status)
             myBtrieve2.btClose()
             myBtrieve2 = Nothing
             myBtrieve.btClose()
