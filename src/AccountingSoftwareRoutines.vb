@@ -171,8 +171,8 @@ Class AccountingSoftwareRoutines
         myCustomers.Initialize(myBtrieve.ThreadIndex)
 
         myBtrieve.SetKeyInt32(CustomerIndex, 0)
-        ' Customers are looked up by index on key 4. Any non-zero status returns an empty name.
-        If myBtrieve.btGetEqual(4, 0) <> 0 Then
+        ' Customers are looked up by index on key 4. Any status but OK returns an empty name.
+        If myBtrieve.btGetEqual(4, 0) <> bts.OK Then
             CustomerName = ""
         Else
             CustomerName = myCustomers.CustomerBillToName
@@ -451,11 +451,9 @@ Class AccountingSoftwareRoutines
         If myBtrieve.btGetEqual(0, 0) = bts.OK Then
 
             'loop through the 10 ship methods and return the names
-            Dim myDescription As String
             Dim i As Short
             For i = 1 To 10
-                myDescription = myDefaultShipMethod.Description(i)
-                gblShipOptions(i - 1).ShipMethod = myDescription
+                gblShipOptions(i - 1).ShipMethod = myDefaultShipMethod.Description(i)
 
             Next
         End If
@@ -828,8 +826,6 @@ Class AccountingSoftwareRoutines
         Dim EndPeriod As Short = GetPeriod(EndDate, 39)
         Dim TotalAmount As Double = 0.0
         Dim CustomerPONo As String = ""
-        Dim CustomerCredits As String = String.Empty
-        Dim myOtherAccountingSoftwareRoutines As New AccountingSoftwareRoutines
 
         'open All data files
         AddDebugLine("  Open Sage50 data files")
@@ -908,7 +904,7 @@ Class AccountingSoftwareRoutines
                 End If
 
                 Dim SkipType As Boolean = False
-                Dim myAvaTaxType As String = Nothing
+                Dim myAvaTaxType As DocumentType
                 Dim myAvaTaxTypeDesc As String = Nothing
 
                 ' Only headers whose sales tax code starts with "AVATAX", in any case, and whose
@@ -985,9 +981,7 @@ Class AccountingSoftwareRoutines
                 ' decides whether the loop continues.
                 i = myBtrieve3.btGetEqual(4, 0)
 
-                Dim myEntityUseCode As String = myCustomers.CustomerID & ":" & myJrnlHdr.Reference
                 Dim ResaleID As String = myCustomers.ResaleNumber
-                Dim thisPeriod As Double = myJrnlHdr.Period
                 'if we have found a transaxtion to report to avalara then add it's data to the transaction header record
                 ' Otherwise, go get the next transaction record for all journals
                 If Not SkipType Then
@@ -1019,7 +1013,6 @@ Class AccountingSoftwareRoutines
                     Else
                         CustomerPONo = myJrnlHdr.PurchaseOrderNumber
                     End If
-                    Dim SalesTaxAccount As Integer = GetTaxAccountIndex(myJrnlHdr.SalesTaxCode)
 
                     'get the number                 
                     Dim InvoiceNumber As String = ""
@@ -1097,7 +1090,7 @@ Class AccountingSoftwareRoutines
                             ' the same code.
                             .code = myCustomers.CustomerID & ":" & InvoiceNumber     'This must be unique for each transaction
                             .date = myJrnlHdr.TrxDate
-                            .type = CType(myAvaTaxType, DocumentType)
+                            .type = myAvaTaxType
                             .purchaseOrderNo = CustomerPONo
                             .totalAmount = CDec(myJrnlHdr.Amount)    'total transaction amount
                             ' The tax is rounded to two decimals through a formatted string. For
@@ -1694,7 +1687,7 @@ Class AccountingSoftwareRoutines
                 End With
                 'update the data
                 Status = myBtrieve.btUpdate(0, 0)
-                If Not Status = 0 Then
+                If Not Status = bts.OK Then
                     ErrMsg = "Update of Sage50 data failed. Status = " & Status
                 End If
             Else
@@ -1776,8 +1769,6 @@ Class AccountingSoftwareRoutines
         Dim myChart As New Chart
         Dim myBtrieve4 As New Btrieve
         Dim myCustomer As New PawCom2.Customers
-        Dim myBtrieve5 As New Btrieve
-        Dim myDefGUI As New DefaultInventoryData
         Dim Status As Integer
         Dim myBlankJrnlRow As JrnlRow
         Dim ARActID As Integer

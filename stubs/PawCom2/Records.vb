@@ -603,16 +603,6 @@ Public Class DefaultCustomerData
 
 End Class
 
-Public Class DefaultInventoryData
-
-    Private h As Btrieve
-
-    Public Sub Initialize(ThreadIndex As Integer)
-        h = Btrieve.Bound(ThreadIndex)
-    End Sub
-
-End Class
-
 Public Class Employees
 
     Private h As Btrieve
