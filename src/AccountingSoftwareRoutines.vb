@@ -1775,7 +1775,7 @@ Class AccountingSoftwareRoutines
         Dim SalesTaxActId As Integer
         Dim AmtChng As Boolean = False
         Dim myPeriod As Short
-        Dim IneligAmount As Decimal
+        Dim TaxChange As Decimal
         Dim Revised As Boolean
         Dim mySalesTaxCode As String = String.Empty
         Dim CRMemoNRecord As Integer
@@ -1836,11 +1836,11 @@ Class AccountingSoftwareRoutines
         ' btBeginTransaction, and a clear flag commits them all.
         Revised = False
         CRMemoNRecord = 0
-        ' IneligAmount is the change in tax, not the new tax: the recomputed total minus the tax
-        ' originally on the document. For example, an original 5.00 recomputed to 7.25 gives 2.25,
-        ' and one recomputed to 3.00 gives -2.00. Every header, summary row, ledger and customer
-        ' history adjustment below adds or subtracts this difference.
-        IneligAmount = CDec(gblTotalTax) - CDec(gblTotalOriginalTax)
+        ' The recomputed total minus the tax originally on the document, not the new tax. For
+        ' example, an original 5.00 recomputed to 7.25 gives 2.25, and one recomputed to 3.00 gives
+        ' -2.00. Every header, summary row, ledger and customer history adjustment below adds or
+        ' subtracts this difference.
+        TaxChange = CDec(gblTotalTax) - CDec(gblTotalOriginalTax)
 
         'Read the original transaction record from the data file
         AddDebugLine("  Fetch JrnHdr record " & gblSelectedTransaction.Reference & " for " & gblSelectedTransaction.CustomerName & " from data file")
@@ -1862,10 +1862,10 @@ Class AccountingSoftwareRoutines
             ' Credit memo headers always add the change. Their PaidOnInvoice also moves by the
             ' same amount, but only when the memo is posted and carries an order number.
             If myJournalHdr.JournalEx = 9 Then
-                myJournalHdr.Amount = CDbl(CDec(myJournalHdr.Amount) + IneligAmount)
+                myJournalHdr.Amount = CDbl(CDec(myJournalHdr.Amount) + TaxChange)
                 If myJournalHdr.OrderNumber <> "" Then
                     If myIsPosted Then
-                        myJournalHdr.PaidOnInvoice = CDbl(CDec(myJournalHdr.PaidOnInvoice) + IneligAmount)
+                        myJournalHdr.PaidOnInvoice = CDbl(CDec(myJournalHdr.PaidOnInvoice) + TaxChange)
                     End If
                 End If
             Else
@@ -1873,9 +1873,9 @@ Class AccountingSoftwareRoutines
                 ' whatever the sign. With a change of 2.25, an amount of 100.00 becomes 102.25 and
                 ' an amount of -100.00 becomes -102.25.
                 If myJournalHdr.Amount >= 0 Then
-                    myJournalHdr.Amount = CDbl(CDec(myJournalHdr.Amount) + IneligAmount)
+                    myJournalHdr.Amount = CDbl(CDec(myJournalHdr.Amount) + TaxChange)
                 Else
-                    myJournalHdr.Amount = CDbl(CDec(myJournalHdr.Amount) - IneligAmount)
+                    myJournalHdr.Amount = CDbl(CDec(myJournalHdr.Amount) - TaxChange)
                 End If
             End If
             myJournalHdr.Amount = gblSelectedTransaction.Amount
@@ -1955,7 +1955,7 @@ Class AccountingSoftwareRoutines
                         ' used for the AR ledger adjustment. Its amount moves by the tax change so
                         ' that it stays in step with the header total.
                         ARActID = myJournalRows.AccountIndex
-                        myJournalRows.Amount = CDbl(CDec(myJournalRows.Amount) + IneligAmount)
+                        myJournalRows.Amount = CDbl(CDec(myJournalRows.Amount) + TaxChange)
                         AddDebugLine("  Update tax on the summary row")
                         Status = myBtrieve1.btUpdate(0, 0)
                         If Not Status = bts.OK Then
@@ -1977,7 +1977,7 @@ Class AccountingSoftwareRoutines
                 myBtrieve.SetKeyInt32(CRMemoNRecord, 0)
                 Status = myBtrieve.btGetEqual(1, 0)
                 If Status = bts.OK Then
-                    myJournalHdr.PaidOnInvoice = CDbl(CDec(myJournalHdr.PaidOnInvoice) - IneligAmount)
+                    myJournalHdr.PaidOnInvoice = CDbl(CDec(myJournalHdr.PaidOnInvoice) - TaxChange)
                     Status = myBtrieve.btUpdate(1, 0)
                     If Not Status = bts.OK Then Revised = True
                 End If
@@ -2048,16 +2048,16 @@ Class AccountingSoftwareRoutines
                     ' side changed.
                     If myJournalHdr.JournalEx = 9 Then
                         If CRMemoNRecord = 0 Then
-                            myChart.Credit(myPeriod) = CDbl(CDec(myChart.Credit(myPeriod)) + IneligAmount)
-                            myChart.Activity(myPeriod) = CDbl(CDec(myChart.Activity(myPeriod)) + IneligAmount)
+                            myChart.Credit(myPeriod) = CDbl(CDec(myChart.Credit(myPeriod)) + TaxChange)
+                            myChart.Activity(myPeriod) = CDbl(CDec(myChart.Activity(myPeriod)) + TaxChange)
                         Else
-                            myChart.Debit(myPeriod) = CDbl(CDec(myChart.Debit(myPeriod)) - IneligAmount)
-                            myChart.Activity(myPeriod) = CDbl(CDec(myChart.Activity(myPeriod)) - IneligAmount)
+                            myChart.Debit(myPeriod) = CDbl(CDec(myChart.Debit(myPeriod)) - TaxChange)
+                            myChart.Activity(myPeriod) = CDbl(CDec(myChart.Activity(myPeriod)) - TaxChange)
                         End If
                     Else
                         'modify the original amounts
-                        myChart.Debit(myPeriod) = CDbl(CDec(myChart.Debit(myPeriod)) + IneligAmount)
-                        myChart.Activity(myPeriod) = CDbl(CDec(myChart.Activity(myPeriod)) + IneligAmount)
+                        myChart.Debit(myPeriod) = CDbl(CDec(myChart.Debit(myPeriod)) + TaxChange)
+                        myChart.Activity(myPeriod) = CDbl(CDec(myChart.Activity(myPeriod)) + TaxChange)
                     End If
                     AddDebugLine("  Update Chart of Accounts detail record in Accounts data file")
                     Status = myBtrieve2.btUpdate(3, 0)
@@ -2081,11 +2081,11 @@ Class AccountingSoftwareRoutines
                 If Status = bts.OK Then
                     'we found the customer record so revise their history
                     If Not myJournalHdr.JournalID = 1 Then
-                        myCustomer.Sales(myPeriod) = CDbl(CDec(myCustomer.Sales(myPeriod)) + IneligAmount)
-                        myCustomer.CurrentBalance = CDbl(CDec(myCustomer.CurrentBalance) + IneligAmount)
+                        myCustomer.Sales(myPeriod) = CDbl(CDec(myCustomer.Sales(myPeriod)) + TaxChange)
+                        myCustomer.CurrentBalance = CDbl(CDec(myCustomer.CurrentBalance) + TaxChange)
                     Else
-                        myCustomer.Sales(myPeriod) = CDbl(CDec(myCustomer.Sales(myPeriod)) + IneligAmount)
-                        myCustomer.Receipts(myPeriod) = CDbl(CDec(myCustomer.Receipts(myPeriod)) + IneligAmount)
+                        myCustomer.Sales(myPeriod) = CDbl(CDec(myCustomer.Sales(myPeriod)) + TaxChange)
+                        myCustomer.Receipts(myPeriod) = CDbl(CDec(myCustomer.Receipts(myPeriod)) + TaxChange)
                     End If
                     ' LastInvoiceAmount takes the header amount as it stands in the record here,
                     ' not the tax change.
@@ -2113,18 +2113,18 @@ Class AccountingSoftwareRoutines
                 If Status = bts.OK Then
                     'revise the sales Tax account total.  reduce the amount
                     If Not myJournalHdr.JournalEx = 9 Then
-                        myChart.Credit(myPeriod) = CDbl(CDec(myChart.Credit(myPeriod)) - IneligAmount)
-                        myChart.Activity(myPeriod) = CDbl(CDec(myChart.Activity(myPeriod)) - IneligAmount)
+                        myChart.Credit(myPeriod) = CDbl(CDec(myChart.Credit(myPeriod)) - TaxChange)
+                        myChart.Activity(myPeriod) = CDbl(CDec(myChart.Activity(myPeriod)) - TaxChange)
                     Else
                         If CRMemoNRecord = 0 Then
                             'there is no corresponding Sales account in the current period because
                             'it has been paid from this current Credit Memo JrnlHdr record
-                            myChart.Debit(myPeriod) = CDbl(CDec(myChart.Debit(myPeriod)) - IneligAmount)
-                            myChart.Activity(myPeriod) = CDbl(CDec(myChart.Activity(myPeriod)) - IneligAmount)
+                            myChart.Debit(myPeriod) = CDbl(CDec(myChart.Debit(myPeriod)) - TaxChange)
+                            myChart.Activity(myPeriod) = CDbl(CDec(myChart.Activity(myPeriod)) - TaxChange)
                         Else
                             'there is a corresponding Sales account in the current period
-                            myChart.Credit(myPeriod) = CDbl(CDec(myChart.Credit(myPeriod)) + IneligAmount)
-                            myChart.Activity(myPeriod) = CDbl(CDec(myChart.Activity(myPeriod)) + IneligAmount)
+                            myChart.Credit(myPeriod) = CDbl(CDec(myChart.Credit(myPeriod)) + TaxChange)
+                            myChart.Activity(myPeriod) = CDbl(CDec(myChart.Activity(myPeriod)) + TaxChange)
                         End If
                     End If
                     AddDebugLine("  Update tax account record from Chart data file")
