@@ -152,16 +152,9 @@ Public Class FrmSelectTransaction
     End Sub
     Private Sub DisplayTransactions()
 
-        Dim CurrentCustomerNumber = String.Empty
         Dim SelectedTransactionType As String
-        Dim SelectedStartJobID As Integer
-        Dim SelectedEndJobID As Integer
-        Dim AsRoutine As New AccountingSoftwareRoutines
 
         Cursor = Cursors.WaitCursor
-
-        SelectedStartJobID = AsRoutine.GetPeriod(StartDate, 28)
-        SelectedEndJobID = AsRoutine.GetPeriod(EndDate, 39)
 
         'Type selection
         SelectedTransactionType = comboType.SelectedItem.ToString
@@ -264,8 +257,8 @@ Public Class FrmSelectTransaction
                                                 AvaTaxStatus = "Changed"
                                             End If
                                         End If
-                                        ' Transactions whose AvaTax status value is 5 get no row.
-                                        If AvataxList(j).status <> 5 Then
+                                        ' Adjusted transactions get no row.
+                                        If AvataxList(j).status <> DocumentStatus.Adjusted Then
                                             Dim lvItem As ListViewItem = LoadTransactionData(AccountingSoftwareList(i), AvaTaxStatus)
                                             If lvItem.Text <> "" Then
                                                 lvTransactions.Items.Add(lvItem)
@@ -360,15 +353,14 @@ Public Class FrmSelectTransaction
         If Status = "New" AndAlso (DocType = "Sales Order" OrElse DocType = "Proposal" OrElse DocType = "Quote") Then
 
             'If tax is already calculated the transaction is marked "Tax Computed"
-            Dim i As Double? = tm.totalTax
             ' A missing totalTax compares as Nothing, which If treats as False, so it shows "Tax
             ' Computed".
-            If i = 0.0 Then
+            If tm.totalTax = 0.0 Then
                 Status = "Calculate only"
             Else
                 Status = "Tax Computed"
             End If
-        ElseIf tm.status = 0 Then
+        ElseIf tm.status = DocumentStatus.Temporary Then
             'Check for unposted transactions
             Status = "Unposted"
         End If
@@ -410,9 +402,9 @@ Public Class FrmSelectTransaction
         Try
 
             ' Any exception while reading either reference counts as no match.
-            Dim AvataxkNRecord As Integer = GetNRecordFromReferenceCode(AvataxTransaction)
+            Dim AvataxNRecord As Integer = GetNRecordFromReferenceCode(AvataxTransaction)
             Dim AccountingNRecord As Integer = GetNRecordFromReferenceCode(AccountingTransaction)
-            If AvataxkNRecord = AccountingNRecord Then
+            If AvataxNRecord = AccountingNRecord Then
                 Return True
             Else
                 Return False
