@@ -99,19 +99,19 @@ Public Class frmShowServerRecords
             ' A service transaction stays black only if some accounting transaction in the same
             ' date range has the same reference-code number. Otherwise it is drawn red and the
             ' status line explains the colour.
-            For Each AvatxTM As Avalara.AvaTax.RestClient.TransactionModel In AvataxTransactions
+            For Each AvataxTM As Avalara.AvaTax.RestClient.TransactionModel In AvataxTransactions
                 Dim NotFound As Boolean = True
 
                 If accountingCount <> 0 Then
                     For y As Integer = 0 To accountingCount - 1
-                        If Matching(AvatxTM, AccountingTransactions.Item(y)) Then
+                        If Matching(AvataxTM, AccountingTransactions.Item(y)) Then
                             NotFound = False
                             Exit For
                         End If
                     Next
                 End If
 
-                With AvatxTM
+                With AvataxTM
                     Dim itm As ListViewItem
                     Dim a() As String
                     ' get type of transaction & invoice number
@@ -281,23 +281,23 @@ Public Class frmShowServerRecords
                 Dim id As Long = CLng(itm.SubItems(31).Text)
                 If id = tm.id Then
                     ' Check for Adjustment Transaction here
-                    If tm.status = 5 Then
+                    If tm.status = DocumentStatus.Adjusted Then
                         DeleteAdjustments = True
                     End If
                     ' Uncommit transaction
                     Dim okToVoid As Boolean = True
-                    ' Only transactions with status 1 or 3 are uncommitted first. All others go
+                    ' Only Saved and Committed transactions are uncommitted first. All others go
                     ' straight to the void call.
-                    If tm.status = 1 OrElse tm.status = 3 Then
+                    If tm.status = DocumentStatus.Saved OrElse tm.status = DocumentStatus.Committed Then
                         Try
                             If gblLocalClient.UncommitTransaction(gblSage50CompanyCode, tm.code, tm.type) IsNot Nothing Then
                                 okToVoid = True
                             End If
                         Catch ex As AvaTaxError
                             ' An uncommit error is shown and blocks the void unless all three
-                            ' hold: the status is 5, the message is "Document not found." and the
-                            ' code is EntityNotFoundError.
-                            If tm.status <> 5 Or ex.error.error.message <> "Document not found." Or ex.error.error.code <> ErrorCodeId.EntityNotFoundError Then
+                            ' hold: the status is Adjusted, the message is "Document not found."
+                            ' and the code is EntityNotFoundError.
+                            If tm.status <> DocumentStatus.Adjusted Or ex.error.error.message <> "Document not found." Or ex.error.error.code <> ErrorCodeId.EntityNotFoundError Then
                                 ShowAvataxError("Uncommit", ex)
                                 okToVoid = False
                             End If
@@ -308,7 +308,6 @@ Public Class frmShowServerRecords
                     End If
                     If okToVoid = True Then
                         ' Void transaction.
-                        Dim VoidedModel As New TransactionModel
                         Dim VoidRequest As New VoidTransactionModel
                         ' Development mode sends DocDeleted, otherwise DocVoided.
                         If gblDevelopmentMode = True Then
@@ -321,9 +320,10 @@ Public Class frmShowServerRecords
                             gblLocalClient.VoidTransaction(gblSage50CompanyCode, tm.code, tm.type, VoidRequest)
 
                         Catch ex As AvaTaxError
-                            ' For status 5, an EntityNotFoundError from the void is not reported.
-                            ' Any other failure is reported, and the loop goes on to the next row.
-                            If tm.status <> 5 Or ex.error.error.code <> ErrorCodeId.EntityNotFoundError Then
+                            ' For an Adjusted transaction, an EntityNotFoundError from the void is
+                            ' not reported. Any other failure is reported, and the loop goes on to
+                            ' the next row.
+                            If tm.status <> DocumentStatus.Adjusted Or ex.error.error.code <> ErrorCodeId.EntityNotFoundError Then
                                 ShowAvataxError("Void Transaction", ex)
                             End If
                         Catch ex As Exception
@@ -339,7 +339,7 @@ Public Class frmShowServerRecords
 
         Threading.Thread.Sleep(1000)
         DisplayTransactions()
-        ' The adjustment notice appears only when a status-5 transaction was selected and the
+        ' The adjustment notice appears only when an Adjusted transaction was selected and the
         ' reloaded list is not empty.
         If DeleteAdjustments And lvTransactions.Items.Count <> 0 Then
             MsgBox("Adjusted transactions are deleted when corresponding Saved transaction is deleted.")
@@ -353,8 +353,8 @@ Public Class frmShowServerRecords
             For Each tm As TransactionModel In AvataxTransactions
                 ' The ID in subitem 31 links the row to its transaction, whatever the sort order.
                 Dim id As Long = CLng(itm.SubItems(31).Text)
-                ' Status 4 transactions are skipped and get no void call.
-                If id = tm.id And tm.status <> 4 Then
+                ' Cancelled transactions are skipped and get no void call.
+                If id = tm.id And tm.status <> DocumentStatus.Cancelled Then
                     ' Void transaction.
                     Dim VoidRequest As New VoidTransactionModel With {
                         .code = VoidReasonCode.DocVoided
@@ -466,19 +466,19 @@ Public Class frmShowServerRecords
         ' rows. It shows a message box for each one naming the void mode.
         For Each tm As TransactionModel In AvataxTransactions
             ' Check for Adjustment Transaction here
-            If tm.status = 5 Then
+            If tm.status = DocumentStatus.Adjusted Then
                 DeleteAdjustments = True
             End If
 
             ' Uncommit transaction
             Dim okToVoid As Boolean = True
-            If tm.status = 1 OrElse tm.status = 3 Then
+            If tm.status = DocumentStatus.Saved OrElse tm.status = DocumentStatus.Committed Then
                 Try
                     If gblLocalClient.UncommitTransaction(gblSage50CompanyCode, tm.code, tm.type) IsNot Nothing Then
                         okToVoid = True
                     End If
                 Catch ex As AvaTaxError
-                    If tm.status <> 5 Or ex.error.error.message <> "Document not found." Or ex.error.error.code <> ErrorCodeId.EntityNotFoundError Then
+                    If tm.status <> DocumentStatus.Adjusted Or ex.error.error.message <> "Document not found." Or ex.error.error.code <> ErrorCodeId.EntityNotFoundError Then
                         ShowAvataxError("Uncommit", ex)
                         okToVoid = False
                     End If
@@ -490,7 +490,6 @@ Public Class frmShowServerRecords
 
             If okToVoid = True Then
                 ' Void transaction.
-                Dim VoidedModel As New TransactionModel
                 Dim VoidRequest As New VoidTransactionModel
                 ' void it
                 If gblDevelopmentMode = True Then
@@ -506,7 +505,7 @@ Public Class frmShowServerRecords
                     gblLocalClient.VoidTransaction(gblSage50CompanyCode, tm.code, tm.type, VoidRequest)
 
                 Catch ex As AvaTaxError
-                    If tm.status <> 5 Or ex.error.error.code <> ErrorCodeId.EntityNotFoundError Then
+                    If tm.status <> DocumentStatus.Adjusted Or ex.error.error.code <> ErrorCodeId.EntityNotFoundError Then
                         ShowAvataxError("Void Transaction", ex)
                     End If
                 Catch ex As Exception
