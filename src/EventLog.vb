@@ -127,30 +127,30 @@ Public Class EventLog
         ' The root must be named Entries, as CreateAvaTaxEventLog writes it; otherwise this is
         ' Nothing and AppendChild throws.
         Dim xLogEntries As XmlElement = DirectCast(xLogDoc.SelectSingleNode("Entries"), XmlElement)
-        Dim xLogEntry As XmlElement = DirectCast(xLogDoc.CreateElement("Entry"), XmlElement)
-        xLogChild = DirectCast(xLogDoc.CreateElement("Index"), XmlElement)
+        Dim xLogEntry As XmlElement = xLogDoc.CreateElement("Entry")
+        xLogChild = xLogDoc.CreateElement("Index")
         xLogChild.InnerText = index.ToString
         xLogEntry.AppendChild(xLogChild)
-        xLogChild = DirectCast(xLogDoc.CreateElement("Time"), XmlElement)
+        xLogChild = xLogDoc.CreateElement("Time")
         ' This is local time in the current culture's format, and Entries converts the text back
         ' to DateTime.
         xLogChild.InnerText = Now.ToString
         xLogEntry.AppendChild(xLogChild)
-        xLogChild = DirectCast(xLogDoc.CreateElement("Message"), XmlElement)
+        xLogChild = xLogDoc.CreateElement("Message")
         xLogChild.InnerText = message
         xLogEntry.AppendChild(xLogChild)
-        xLogChild = DirectCast(xLogDoc.CreateElement("Type"), XmlElement)
+        xLogChild = xLogDoc.CreateElement("Type")
         ' VB's implicit enum-to-string conversion stores the numeric value, for example
         ' Information as 4.
         xLogChild.InnerText = type
         xLogEntry.AppendChild(xLogChild)
-        xLogChild = DirectCast(xLogDoc.CreateElement("EventID"), XmlElement)
+        xLogChild = xLogDoc.CreateElement("EventID")
         xLogChild.InnerText = eventID.ToString
         xLogEntry.AppendChild(xLogChild)
-        xLogChild = DirectCast(xLogDoc.CreateElement("Category"), XmlElement)
+        xLogChild = xLogDoc.CreateElement("Category")
         xLogChild.InnerText = category.ToString
         xLogEntry.AppendChild(xLogChild)
-        xLogChild = DirectCast(xLogDoc.CreateElement("RawData"), XmlElement)
+        xLogChild = xLogDoc.CreateElement("RawData")
         Dim data As String = ""
         If rawData IsNot Nothing Then
             data = System.Text.Encoding.Unicode.GetString(rawData)
@@ -162,7 +162,6 @@ Public Class EventLog
         ' told.
         Try
             xLogDoc.Save(mFilename)
-            index += 1
         Catch ex As Exception
             MsgBox("Exception: " & ex.Message, MsgBoxStyle.Critical Or MsgBoxStyle.OkOnly)
         End Try
