@@ -67,20 +67,15 @@ Namespace AvaTax_for_Sage_50
             LvTransactions.FullRowSelect = True
             Dim my_item As ListViewItem
 
-            Dim amount As Double
-            Dim taxamount As Double
-
             For Each T As Transaction In gblTransactions
                 my_item = New ListViewItem(T.MyType)
                 my_item.SubItems.Add(T.TrxDate)
                 my_item.SubItems.Add(T.Reference)
                 my_item.SubItems.Add(T.CustomerName)
-                amount = T.Amount
-                taxamount = T.Tax
                 ' The Standard format uses thousands separators and two decimals, so 1234.5 shows
                 ' as "1,234.50".
-                my_item.SubItems.Add(Format(amount, "Standard"))
-                my_item.SubItems.Add(Format(taxamount, "Standard"))
+                my_item.SubItems.Add(Format(T.Amount, "Standard"))
+                my_item.SubItems.Add(Format(T.Tax, "Standard"))
                 my_item.SubItems.Add(T.MyStatus)
                 my_item.SubItems.Add(T.CustomerPO)
                 my_item.Tag = T.NRecord
@@ -282,8 +277,7 @@ Namespace AvaTax_for_Sage_50
 
         Private Sub Fsw_Changed(sender As Object, e As System.IO.FileSystemEventArgs) Handles Fsw.Changed
 
-            Dim changetype = e.Name
-            Dim fname = gblSage50CompanyPath & "\" & changetype
+            Dim fname = gblSage50CompanyPath & "\" & e.Name
             Dim dLastWrite = System.IO.File.GetLastWriteTime(fname)
             MsgBox(fname & vbNewLine & dLastWrite)
 
@@ -324,7 +318,7 @@ Namespace AvaTax_for_Sage_50
 
         Private Sub ToolStrip_MenuItem_Configuration_Click(sender As System.Object, e As System.EventArgs) Handles ToolStrip_MenuItem_Configuration.Click
 
-            Dim frmConfig As New FormConfiguration(CType(Me, Form))
+            Dim frmConfig As New FormConfiguration(Me)
             frmConfig.Owner = Me
             SecurityDataSpecified()
             frmConfig.ShowDialog()
