@@ -272,10 +272,9 @@ Public Class formConfiguration
         Me.Cursor = Cursors.WaitCursor
 
         Dim auditRecords As List(Of AuditModel)
-        Dim d = DateAndTime.Now
-        Dim d1 = d.AddHours(-1)
-        Dim startDate = d1.ToUniversalTime().ToString("u")
-        Dim endDate = d.ToUniversalTime().ToString("u")
+        Dim endTime = DateAndTime.Now
+        Dim startDate = endTime.AddHours(-1).ToUniversalTime().ToString("u")
+        Dim endDate = endTime.ToUniversalTime().ToString("u")
         MsgBox(startDate & vbCrLf & endDate)
 
         Try
@@ -285,8 +284,7 @@ Public Class formConfiguration
             End If
 
             For Each auditRecord In auditRecords
-                Dim msg As String = Nothing
-                msg = "Transaction ID:  " & auditRecord.transactionId
+                Dim msg As String = "Transaction ID:  " & auditRecord.transactionId
                 msg &= vbCrLf & "AccountID:  " & auditRecord.accountId
                 If auditRecord.ipAddress IsNot Nothing Then
                     msg &= vbCrLf & "IP Address:  " & auditRecord.ipAddress
@@ -320,8 +318,7 @@ Public Class formConfiguration
                 MsgBox(msg, MsgBoxStyle.OkOnly, "Audit Information")
             Next
         Catch ex As AvaTaxError
-            Dim err = ex
-            Global1.ShowAvataxError("Show Server Event Log", err)
+            Global1.ShowAvataxError("Show Server Event Log", ex)
         Catch ex As Exception
             MsgBox("Error getting Account data:" & vbCrLf & ex.Message)
         End Try
@@ -343,7 +340,7 @@ Public Class formConfiguration
             Select Case TabControl1.SelectedIndex
                 Case 2, 3, 4
                     Dim msg As String
-                    If If(Global1.gblSage50CompanyName, "") = "" Then
+                    If Global1.gblSage50CompanyName = "" Then
                         msg = "You need to complete the information on the Sage50 and Connection tabs "
                     Else
                         msg = "You need to complete the information on the Connection tab "
@@ -355,7 +352,7 @@ Public Class formConfiguration
         Else
             Select Case TabControl1.SelectedIndex
                 Case 2, 3, 4
-                    If If(Global1.gblSage50CompanyName, "") = "" Then
+                    If Global1.gblSage50CompanyName = "" Then
                         MsgBox("You need to complete the information on the Sage50 tab before you can access this tab")
                         e.Cancel = True
                     End If
