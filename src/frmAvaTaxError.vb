@@ -60,13 +60,13 @@ Public Class frmAvaTaxError
         End If
 
         Select Case severity
-            Case 0
+            Case SeverityLevel.Success
                 S = "Success"
-            Case 1
+            Case SeverityLevel.Warning
                 S = "Warning"
-            Case 2
+            Case SeverityLevel.Error
                 S = "Error"
-            Case 3
+            Case SeverityLevel.Exception
                 S = "Exception"
             Case 4
                 S = "Unknown"

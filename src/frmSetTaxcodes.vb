@@ -266,8 +266,6 @@ Public Class frmSetTaxcodes
     Private Sub BtnChangeTaxCodes_Click(sender As Object, e As EventArgs) Handles btnChangeTaxCodes.Click
         Me.Cursor = Cursors.WaitCursor
 
-        Dim allTaxCodes As List(Of Sage50SalesTaxCodeModel) = New List(Of Sage50SalesTaxCodeModel)
-
         Dim chgAddresses As List(Of Sage50SalesTaxCodeUpdateModel) = New List(Of Sage50SalesTaxCodeUpdateModel)
         Dim chgAddress As Sage50SalesTaxCodeUpdateModel
 
