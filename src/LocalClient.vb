@@ -269,17 +269,17 @@ Public Class LocalClient
             ' This assumes the error carries at least one detail with a number. If it does not,
             ' the exception raised here is thrown inside the Catch and leaves the method instead
             ' of returning Nothing.
-            Dim e As Integer = ax.error.error.details(0).number.Value
+            Dim errNumber As Integer = ax.error.error.details(0).number.Value
             ' With gblIgnoreError4 set, error 4 is neither logged nor shown. The method just
             ' returns Nothing, the same result as any other failure.
-            If e = 4 AndAlso gblIgnoreError4 Then
+            If errNumber = 4 AndAlso gblIgnoreError4 Then
                 ' do not display this error.
             Else
                 If gblEventLogging Then
                     LogError("GetTransactionById error: " & ax.Message, ax)
                 End If
                 ' Error 5 is logged but kept out of the message box by this empty branch.
-                If e = 5 Then
+                If errNumber = 5 Then
                 Else
                     ShowAvataxError("GetTransactionByID", ax)
                 End If
@@ -289,17 +289,17 @@ Public Class LocalClient
     End Function
 
     'retrieve list of Tax Codes 
-    Function ListTaxCodes(filter As String, [stop] As Integer, skip As Integer, orderBy As String) As FetchResult(Of TaxCodeModel)
+    Function ListTaxCodes(filter As String, top As Integer, skip As Integer, orderBy As String) As FetchResult(Of TaxCodeModel)
         If gblEventLogging Then
             Try
-                gblLocalEventLog.WriteEntry("ListTaxCodes('" & filter & "'," & [stop] & "," & skip & ".'" & orderBy & "')")
+                gblLocalEventLog.WriteEntry("ListTaxCodes('" & filter & "'," & top & "," & skip & ".'" & orderBy & "')")
                 T1 = DateTime.UtcNow.Ticks \ 10000
             Catch ex As Exception
                 ShowEventLogError("ListTaxCodes entry", ex)
             End Try
         End If
         Try
-            Dim result As FetchResult(Of TaxCodeModel) = myClient.ListTaxCodes(filter, [stop], skip, orderBy)
+            Dim result As FetchResult(Of TaxCodeModel) = myClient.ListTaxCodes(filter, top, skip, orderBy)
             If gblEventLogging Then
                 Try
                     T1 = DateTime.UtcNow.Ticks \ 10000 - T1
@@ -327,10 +327,10 @@ Public Class LocalClient
     End Function
 
     'retrieve list of tax codes for a company
-    Function ListTaxCodesByCompany(Company As String, filter As String, include As String, [stop] As Integer, skip As Integer, orderBy As String) As FetchResult(Of TaxCodeModel)
+    Function ListTaxCodesByCompany(Company As String, filter As String, include As String, top As Integer, skip As Integer, orderBy As String) As FetchResult(Of TaxCodeModel)
         If gblEventLogging Then
             Try
-                gblLocalEventLog.WriteEntry("ListTaxCodesByCompany('" & Company & "','" & filter & "'," & [stop] & "," & skip & ".'" & orderBy & "')")
+                gblLocalEventLog.WriteEntry("ListTaxCodesByCompany('" & Company & "','" & filter & "'," & top & "," & skip & ".'" & orderBy & "')")
                 T1 = DateTime.UtcNow.Ticks \ 10000
             Catch ex As Exception
                 ShowEventLogError("ListTaxCodesByCompany entry", ex)
@@ -340,7 +340,7 @@ Public Class LocalClient
             ' Company must hold a whole number, since CInt turns it into the company id. A
             ' non-numeric value raises a cast exception, which the AvaTaxError catch below does
             ' not handle.
-            Dim result As FetchResult(Of TaxCodeModel) = myClient.ListTaxCodesByCompany(CInt(Company), filter, include, [stop], skip, orderBy)
+            Dim result As FetchResult(Of TaxCodeModel) = myClient.ListTaxCodesByCompany(CInt(Company), filter, include, top, skip, orderBy)
             If gblEventLogging Then
                 Try
                     T1 = DateTime.UtcNow.Ticks \ 10000 - T1
@@ -364,17 +364,17 @@ Public Class LocalClient
     End Function
 
     'list entity use codes
-    Function ListEntityUseCodes(filter As String, [stop] As Integer, skip As Integer, orderBy As String) As FetchResult(Of EntityUseCodeModel)
+    Function ListEntityUseCodes(filter As String, top As Integer, skip As Integer, orderBy As String) As FetchResult(Of EntityUseCodeModel)
         If gblEventLogging Then
             Try
-                gblLocalEventLog.WriteEntry("ListEntityUsexCodes('" & filter & "'," & [stop] & "," & skip & ".'" & orderBy & "')")
+                gblLocalEventLog.WriteEntry("ListEntityUsexCodes('" & filter & "'," & top & "," & skip & ".'" & orderBy & "')")
                 T1 = DateTime.UtcNow.Ticks \ 10000
             Catch ex As Exception
                 ShowEventLogError("ListEntityUseCodes entry", ex)
             End Try
         End If
         Try
-            Dim er As FetchResult(Of EntityUseCodeModel) = myClient.ListEntityUseCodes(filter, [stop], skip, orderBy)
+            Dim er As FetchResult(Of EntityUseCodeModel) = myClient.ListEntityUseCodes(filter, top, skip, orderBy)
             If gblEventLogging Then
                 Try
                     T1 = DateTime.UtcNow.Ticks \ 10000 - T1
@@ -394,17 +394,17 @@ Public Class LocalClient
     End Function
 
     'list transactions by company
-    Function ListTransactionsByCompany(companyCode As String, include As String, filter As String, [stop] As Integer, skip As Integer, OrderBy As String) As FetchResult(Of TransactionModel)
+    Function ListTransactionsByCompany(companyCode As String, include As String, filter As String, top As Integer, skip As Integer, OrderBy As String) As FetchResult(Of TransactionModel)
         If gblEventLogging Then
             Try
-                gblLocalEventLog.WriteEntry("ListTransactionsByCompany('" & companyCode & "','" & include & "','" & filter & "'," & [stop] & "," & skip & ".'" & OrderBy & "')")
+                gblLocalEventLog.WriteEntry("ListTransactionsByCompany('" & companyCode & "','" & include & "','" & filter & "'," & top & "," & skip & ".'" & OrderBy & "')")
                 T1 = DateTime.UtcNow.Ticks \ 10000
             Catch ex As Exception
                 ShowEventLogError("ListTransactionsByCompany entry", ex)
             End Try
         End If
         Try
-            Dim tx As FetchResult(Of TransactionModel) = myClient.ListTransactionsByCompany(companyCode, Nothing, include, filter, [stop], skip, OrderBy)
+            Dim tx As FetchResult(Of TransactionModel) = myClient.ListTransactionsByCompany(companyCode, Nothing, include, filter, top, skip, OrderBy)
             If gblEventLogging Then
                 Try
                     T1 = DateTime.UtcNow.Ticks \ 10000 - T1
@@ -522,17 +522,17 @@ Public Class LocalClient
     End Function
 
     'query accessible taxcodes
-    Function QueryTaxCodes(Filter As String, include As String, top As Integer?, [stop] As Integer, OrderBy As String) As FetchResult(Of TaxCodeModel)
+    Function QueryTaxCodes(Filter As String, include As String, top As Integer?, skip As Integer, OrderBy As String) As FetchResult(Of TaxCodeModel)
         If gblEventLogging Then
             Try
-                gblLocalEventLog.WriteEntry("QueryTaxCodes('" & Filter & "','" & include & "'," & If(top.HasValue, CStr(top.GetValueOrDefault()), Nothing) & "." & [stop] & ",'" & OrderBy & "')")
+                gblLocalEventLog.WriteEntry("QueryTaxCodes('" & Filter & "','" & include & "'," & If(top.HasValue, CStr(top.GetValueOrDefault()), Nothing) & "." & skip & ",'" & OrderBy & "')")
                 T1 = DateTime.UtcNow.Ticks \ 10000
             Catch ex As Exception
                 ShowEventLogError("QueryTaxCodes entry", ex)
             End Try
         End If
         Try
-            Dim gl As FetchResult(Of TaxCodeModel) = myClient.QueryTaxCodes(Filter, include, top, [stop], OrderBy)
+            Dim gl As FetchResult(Of TaxCodeModel) = myClient.QueryTaxCodes(Filter, include, top, skip, OrderBy)
             If gblEventLogging Then
                 Try
                     T1 = DateTime.UtcNow.Ticks \ 10000 - T1
@@ -552,7 +552,7 @@ Public Class LocalClient
     End Function
 
     'resolve an address
-    Function ResolveAddress(Line1 As String, line2 As String, line3 As String, city As String, region As String, postalCode As String, country As String, myTestCase As TextCase?) As AddressResolutionModel
+    Function ResolveAddress(Line1 As String, line2 As String, line3 As String, city As String, region As String, postalCode As String, country As String, myTextCase As TextCase?) As AddressResolutionModel
         If gblEventLogging Then
             Try
                 gblLocalEventLog.WriteEntry("ResolveAddress('" & Line1 & "','" & line2 & "','" & line3 & "'.'" & city & "','" & region & "','" & postalCode & "','" & country & "')")
@@ -562,7 +562,7 @@ Public Class LocalClient
             End Try
         End If
         Try
-            Dim gl As AddressResolutionModel = myClient.ResolveAddress(Line1, line2, line3, city, region, postalCode, country, myTestCase)
+            Dim gl As AddressResolutionModel = myClient.ResolveAddress(Line1, line2, line3, city, region, postalCode, country, myTextCase)
             If gblEventLogging Then
                 Try
                     T1 = DateTime.UtcNow.Ticks \ 10000 - T1
@@ -594,11 +594,11 @@ Public Class LocalClient
         End If
         Try
             tx = myClient.UncommitTransaction(CompanyCode, EncodedString(TransactionCode), myDocumentType, "")
-        Catch axx As AvaTaxError
+        Catch ax As AvaTaxError
             If gblEventLogging Then
-                LogError("UncommitTransaction error: " & axx.Message, axx)
+                LogError("UncommitTransaction error: " & ax.Message, ax)
             End If
-            ShowAvataxError("Uncommit Transaction", axx)
+            ShowAvataxError("Uncommit Transaction", ax)
             Return Nothing
         Catch ex As Exception
             ' A non-AvaTax exception is shown and not rethrown, and the method returns Nothing
